@@ -62,7 +62,7 @@ Module compressData
     ''' <param name="Myzipfile">Output zipfile with full path and file name</param>
     Public Sub ZIP(ByVal astrFileNames() As String, ByVal Myzipfile As String)
         Dim i As Integer
-        Dim myCRC32 As New ICSharpCode.SharpZipLib.Checksums.Crc32
+        Dim myCRC32 As New ICSharpCode.SharpZipLib.Checksum.Crc32
         Dim intCounter As Integer
         Dim strFile As String
         Dim strmFile As FileStream

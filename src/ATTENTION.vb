@@ -1,0 +1,2 @@
+Public Class ATTENTION
+End Class

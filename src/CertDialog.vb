@@ -1,0 +1,2 @@
+Public Class CertDialog
+End Class

@@ -1,0 +1,2 @@
+Public Class ZIPProress
+End Class

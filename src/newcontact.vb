@@ -1,0 +1,2 @@
+Public Class newcontact
+End Class
