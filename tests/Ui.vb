@@ -1,0 +1,216 @@
+Imports System.Collections.Concurrent
+Imports System.Net.Sockets
+Imports System.Threading
+Imports SecureMessenger
+
+''' <summary>
+''' Runs the tests' bodies on one UI thread, answers the program's dialogs as a user would
+''' (message boxes are read and closed), and starts the program as one of the test mailboxes'
+''' users (alice, bob, carol of example.test on this machine's mail servers).
+''' </summary>
+Public Module Ui
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Unexpected As New List(Of String)
+    Private ReadOnly answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly handled As New HashSet(Of Form)
+    Private ReadOnly work As New BlockingCollection(Of Action)
+    Private ticker As System.Windows.Forms.Timer
+    Private waiting As New Dictionary(Of Form, Integer)
+    Private current As String
+    Private mainShown As Boolean
+    Private ReadOnly saved As New Dictionary(Of String, String())
+
+    Public Sub Run(ByVal body As Action)
+        SyncLock work
+            If ticker Is Nothing Then
+                Dim t As New Thread(AddressOf Loop_)
+                t.IsBackground = True
+                t.SetApartmentState(ApartmentState.STA)
+                t.Start()
+            End If
+        End SyncLock
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEventSlim()
+        work.Add(Sub()
+                     Try
+                         Messages.Clear()
+                         Unexpected.Clear()
+                         answers.Clear()
+                         body()
+                     Catch ex As Exception
+                         failure = ex
+                     End Try
+                     done.Set()
+                 End Sub)
+        done.Wait()
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Private Sub Loop_()
+        ticker = New System.Windows.Forms.Timer With {.Interval = 150}
+        AddHandler ticker.Tick, AddressOf Tick
+        ticker.Start()
+        For Each job As Action In work.GetConsumingEnumerable()
+            job()
+        Next
+    End Sub
+
+    ''' <summary>The next dialog of type T that opens is answered by the action.</summary>
+    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T))
+        answers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) action(CType(f, T))))
+    End Sub
+
+    Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Visible OrElse Not f.Modal OrElse handled.Contains(f) Then Continue For
+            If f.GetType().Name = "MessageBoxForm" Then
+                handled.Add(f)
+                Messages.Add(MessageText(f))
+                f.Close()
+                Continue For
+            End If
+            Dim i As Integer = answers.FindIndex(Function(a) a.Key Is f.GetType())
+            If i >= 0 Then
+                Dim action As Action(Of Form) = answers(i).Value
+                answers.RemoveAt(i)
+                handled.Add(f)
+                action(f)
+            Else
+                waiting(f) = If(waiting.ContainsKey(f), waiting(f), 0) + 1
+                If waiting(f) > 20 Then
+                    handled.Add(f)
+                    Unexpected.Add(f.GetType().Name)
+                    f.Close()
+                End If
+            End If
+        Next
+    End Sub
+
+    Private Function MessageText(ByVal f As Form) As String
+        For Each field In f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If field.FieldType Is GetType(String) AndAlso field.Name.Contains("text") Then Return CStr(field.GetValue(f))
+        Next
+        Return f.Text
+    End Function
+
+    ''' <summary>Lets the program's message loop run for a while (timers, delivery).</summary>
+    Public Sub Pause(ByVal ms As Integer)
+        Dim until As Date = Now.AddMilliseconds(ms)
+        While Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    Public ReadOnly Property MainForm As SecureMessenger.Main
+        Get
+            Return SecureMessenger.My.MyProject.Forms.Main
+        End Get
+    End Property
+
+    Public Function Address(ByVal user As String) As String
+        Return user & "@example.test"
+    End Function
+
+    Public Function WorkFolder(ByVal user As String) As String
+        Return Path.Combine(Environment.GetEnvironmentVariable("HOME"), user & "-work")
+    End Function
+
+    ''' <summary>
+    ''' Closes the program if it runs, puts the user's settings in the registry (a new user gets
+    ''' the test mailbox, this machine's servers and a key made through CertificateData) and
+    ''' starts the program again.
+    ''' </summary>
+    Public Sub Become(ByVal user As String, Optional ByVal start As Boolean = True)
+        If current IsNot Nothing Then saved(current) = Enumerable.Range(1, 14).Select(Function(i) RegistryOp.LoadFromreg(i)).ToArray()
+        CloseMain()
+        current = user
+        If saved.ContainsKey(user) Then
+            For i As Integer = 1 To 14
+                RegistryOp.SaveInreg(saved(user)(i - 1), i)
+            Next
+        Else
+            For i As Integer = 1 To 14
+                RegistryOp.SaveInreg("", i)
+            Next
+            RegistryOp.SaveInreg(StrConv(user, VbStrConv.ProperCase) & " Tester", 2)
+            RegistryOp.SaveInreg(Address(user), 3)
+            RegistryOp.SaveInreg(Address(user), 4)
+            RegistryOp.SaveInreg(user & "pw", 5)
+            RegistryOp.SaveInreg(WorkFolder(user), 6)
+            RegistryOp.SaveInreg("localhost", 7)
+            RegistryOp.SaveInreg("localhost", 8)
+            RegistryOp.SaveInreg(Address("carol"), 11)
+            Directory.CreateDirectory(WorkFolder(user) & "/temp")
+            MakeKey(user)
+        End If
+        If start Then StartMain()
+    End Sub
+
+    ''' <summary>Makes the user's key as a user does: CertificateData with the key's fields.</summary>
+    Public Sub MakeKey(ByVal user As String)
+        Dim f As New CertificateData
+        f.Show()
+        f.TextBoxCompany.Text = "Tests"
+        f.TextBoxCity.Text = "Sydney"
+        f.TextBoxState.Text = "NSW"
+        f.TextBoxPassword.Text = user & "key"
+        f.OK_Button.PerformClick()
+        ' The key maker may finish after CertificateData looked: the next start finishes the job.
+        For i As Integer = 1 To 40
+            If RegistryOp.LoadFromreg(1) <> "new" Then Exit For
+            Pause(500)
+            MakeCert.SaveCert()
+        Next
+    End Sub
+
+    Public Sub StartMain()
+        CloseMain()
+        Main.EmailsTable = New DataTable("Emails")
+        Main.ContactsTable = New DataTable("Contacts")
+        Main.SentTable = New DataTable("SentEmails")
+        mainShown = True
+        MainForm.Show()
+        MainForm.Timer1.Stop()
+    End Sub
+
+    Public Sub CloseMain()
+        If Not mainShown Then Return
+        mainShown = False
+        MainForm.Timer1.Stop()
+        MainForm.Close()
+        SecureMessenger.My.MyProject.Forms.Main = Nothing
+    End Sub
+
+    ''' <summary>Number of mails in a test mailbox, asked of the POP3 server.</summary>
+    Public Function MailCount(ByVal user As String, Optional ByVal deleteAll As Boolean = False) As Integer
+        Using client As New TcpClient("localhost", 110), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream())
+            writer.AutoFlush = True
+            reader.ReadLine()
+            writer.Write("USER " & Address(user) & vbCrLf) : reader.ReadLine()
+            writer.Write("PASS " & user & "pw" & vbCrLf) : reader.ReadLine()
+            writer.Write("STAT" & vbCrLf)
+            Dim count As Integer = CInt(reader.ReadLine().Split(" "c)(1))
+            For i As Integer = 1 To If(deleteAll, count, 0)
+                writer.Write("DELE " & i & vbCrLf) : reader.ReadLine()
+            Next
+            writer.Write("QUIT" & vbCrLf) : reader.ReadLine()
+            Return count
+        End Using
+    End Function
+
+    ''' <summary>Waits until the mailbox holds at least count mails (delivery takes a moment).</summary>
+    Public Function WaitForMail(ByVal user As String, ByVal count As Integer) As Integer
+        Dim n As Integer = 0
+        For i As Integer = 1 To 60
+            n = MailCount(user)
+            If n >= count Then Exit For
+            Pause(250)
+        Next
+        Return n
+    End Function
+
+    Public Sub EmptyMailbox(ByVal user As String)
+        MailCount(user, True)
+    End Sub
+End Module
