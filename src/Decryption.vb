@@ -43,7 +43,7 @@ Module Decryption
             subj = myenvlp.RecipientInfos(0).RecipientIdentifier.Value
             signerinfo.SThumbprint = "Not available"
             tmp = subj.IssuerName
-            myenvlp.Decrypt(myenvlp.RecipientInfos(0))
+            myenvlp.Decrypt(New System.Security.Cryptography.X509Certificates.X509Certificate2Collection(MakeCert.GetCertificate(RegistryOp.LoadFromreg(1))))
             bbb = myenvlp.ContentInfo.Content
             start = 0
             If bbb.Length < 4 Then

@@ -44,8 +44,9 @@ Module Encryption
             msgContent = New ContentInfo(bodybytes)
 
             Dim envelopedMsg As New EnvelopedCms(msgContent)
-            Dim recipient As New CmsRecipient(SubjectIdentifierType.IssuerAndSerialNumber, Rcert)
-            envelopedMsg.Encrypt(recipient)
+            ' For the recipient and, so that the Sent box can open it, for the sender too.
+            Dim recipients As New CmsRecipientCollection(SubjectIdentifierType.IssuerAndSerialNumber, New X509Certificate2Collection({Rcert, Scert}))
+            envelopedMsg.Encrypt(recipients)
             Dim encodedEnvelopedCms As Byte() = envelopedMsg.Encode()
             encodedEnvelopedCms = ConverTo64baseArray(encodedEnvelopedCms)
             encodedEnvelopedCms = formatarray(encodedEnvelopedCms, 76)

@@ -23,7 +23,7 @@ Public Class Main
     End Sub
 
     Public Shared Myemail As Email
-    Public Const keysubject As String = "Message contains KEY for Secure Messenger(www.cyrevan.example)"
+    Public Const keysubject As String = "Message contains KEY for Secure Messenger(www.product.example)"
     Public Const donotreply As String = "Don't Reply"
     Public Const exchangekey As String = "Exchange"
     Public Const EmailGOODtype As String = "Decrypted"
@@ -555,7 +555,7 @@ esta:
         End If
     End Sub
 
-    Private Sub DataGridViewContacts_CellContentDoubleClick1(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridViewContacts_CellContentDoubleClick1(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewContacts.CellContentDoubleClick
         If DataGridViewContacts.Rows.Count > 0 Then
             If DataGridViewContacts.CurrentRow.DataBoundItem("Status:") = "OK" Then
                 If MakeCert.CheckCertificate(DataGridViewContacts.CurrentRow.DataBoundItem("Number:")) Then
@@ -923,7 +923,7 @@ esta:
 
                         Dim count As Integer
                         Do While Not IsNothing(entry)
-                            Dim targetPath As String = strFileLocation & "\" & entry.Name.ToString()
+                            Dim targetPath As String = Path.Combine(strFileLocation, entry.Name.ToString())
                             If Not IsInsideFolder(strFileLocation, targetPath) Then
                                 entry = zipinput.GetNextEntry()
                                 Continue Do

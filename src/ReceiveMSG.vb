@@ -261,6 +261,9 @@ Public Class ReceiveMSG
                         'is not empty will be auto replied and forwarded. 
                     Else
                         If NormalMessageProc() = False Then
+                            ' The mail stays in the mailbox: end this receive rather than fetch it again.
+                            POP3.connect()
+                            Exit Do
                         End If
                     End If
                 End If

@@ -90,8 +90,8 @@ Module compressData
 
                 ' Parse the file name from the path and
                 ' add to the array.
-                ' Everything after the last "\"
-                strEntryParts = Split(strFile, "\")
+                ' Everything after the last "\" or "/"
+                strEntryParts = Split(Replace(strFile, "/", "\"), "\")
                 astrFileNames(i) = strEntryParts(strEntryParts.Length - 1)
                 ZIPProress.Label1.Text = "Compressing file: " & astrFileNames(i)
                 pb = pb + stp
