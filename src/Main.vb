@@ -139,7 +139,7 @@ Public Class Main
                     Dim fromcert = New X509Certificate2(File.FullName)
                     coincidence = False
                     If Not MakeCert.CheckCertificate(fromcert.Thumbprint) Then
-                        MakeCert.Mystore.Open(OpenFlags.MaxAllowed)
+                        MakeCert.Mystore.Open(OpenFlags.ReadWrite)
                         MakeCert.Mystore.Add(fromcert)
                         MakeCert.Mystore.Close()
                     End If
@@ -789,7 +789,7 @@ esta:
             tmp2 = KeysFolder & tmp
             If My.Computer.FileSystem.FileExists(tmp2) Then
                 Dim keyfile = New X509Certificate2(tmp2)
-                MakeCert.Mystore.Open(OpenFlags.MaxAllowed)
+                MakeCert.Mystore.Open(OpenFlags.ReadWrite)
                 MakeCert.Mystore.Remove(keyfile)
                 MakeCert.Mystore.Close()
                 Try

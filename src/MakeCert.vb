@@ -2,7 +2,8 @@ Imports System.Security.Cryptography.X509Certificates
 
 ''' <summary>
 ''' The user's certificate store (My, CurrentUser) and the key operations the forms share.
-''' Callers open and close Mystore themselves when they walk it.
+''' Callers open and close Mystore themselves; Mono opens it read-only for OpenFlags.MaxAllowed,
+''' so the callers that write to it open it ReadWrite.
 ''' </summary>
 Module MakeCert
     Public Mystore As New X509Store(StoreName.My, StoreLocation.CurrentUser)
@@ -27,7 +28,7 @@ Module MakeCert
     Public Sub RemoveCertificate(ByVal thumbprint As String)
         Dim cert As X509Certificate2 = GetCertificate(thumbprint)
         If cert Is Nothing Then Exit Sub
-        Mystore.Open(OpenFlags.MaxAllowed)
+        Mystore.Open(OpenFlags.ReadWrite)
         Mystore.Remove(cert)
         Mystore.Close()
     End Sub

@@ -370,7 +370,7 @@ L0:             Application.DoEvents()
 
                     If MakeCert.CheckCertificate(ClientCert.Thumbprint) = False Then
 
-                        MakeCert.Mystore.Open(OpenFlags.MaxAllowed)
+                        MakeCert.Mystore.Open(OpenFlags.ReadWrite)
                         MakeCert.Mystore.Add(ClientCert)
                         MakeCert.Mystore.Close()
                     End If

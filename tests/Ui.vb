@@ -74,7 +74,8 @@ Public Module Ui
                 Dim action As Action(Of Form) = answers(i).Value
                 answers.RemoveAt(i)
                 handled.Add(f)
-                action(f)
+                ' Run from the message loop, not the tick: a dialog the action opens is answered too.
+                f.BeginInvoke(action, f)
             Else
                 waiting(f) = If(waiting.ContainsKey(f), waiting(f), 0) + 1
                 If waiting(f) > 20 Then
@@ -121,11 +122,11 @@ Public Module Ui
     ''' the test mailbox, this machine's servers and a key made through CertificateData) and
     ''' starts the program again.
     ''' </summary>
-    Public Sub Become(ByVal user As String, Optional ByVal start As Boolean = True)
+    Public Sub Become(ByVal user As String, Optional ByVal fresh As Boolean = False, Optional ByVal makeKey As Boolean = True, Optional ByVal start As Boolean = True)
         If current IsNot Nothing Then saved(current) = Enumerable.Range(1, 14).Select(Function(i) RegistryOp.LoadFromreg(i)).ToArray()
         CloseMain()
         current = user
-        If saved.ContainsKey(user) Then
+        If saved.ContainsKey(user) And Not fresh Then
             For i As Integer = 1 To 14
                 RegistryOp.SaveInreg(saved(user)(i - 1), i)
             Next
@@ -142,7 +143,7 @@ Public Module Ui
             RegistryOp.SaveInreg("localhost", 8)
             RegistryOp.SaveInreg(Address("carol"), 11)
             Directory.CreateDirectory(WorkFolder(user) & "/temp")
-            MakeKey(user)
+            If makeKey Then Ui.MakeKey(user)
         End If
         If start Then StartMain()
     End Sub
@@ -151,11 +152,15 @@ Public Module Ui
     Public Sub MakeKey(ByVal user As String)
         Dim f As New CertificateData
         f.Show()
-        f.TextBoxCompany.Text = "Tests"
+        f.TextBoxCompany.Text = "Tests" & Now.Ticks
         f.TextBoxCity.Text = "Sydney"
         f.TextBoxState.Text = "NSW"
         f.TextBoxPassword.Text = user & "key"
         f.OK_Button.PerformClick()
+        WaitForKey()
+    End Sub
+
+    Public Sub WaitForKey()
         ' The key maker may finish after CertificateData looked: the next start finishes the job.
         For i As Integer = 1 To 40
             If RegistryOp.LoadFromreg(1) <> "new" Then Exit For
@@ -175,10 +180,11 @@ Public Module Ui
     End Sub
 
     Public Sub CloseMain()
-        If Not mainShown Then Return
+        If mainShown Then
+            MainForm.Timer1.Stop()
+            MainForm.Close()
+        End If
         mainShown = False
-        MainForm.Timer1.Stop()
-        MainForm.Close()
         SecureMessenger.My.MyProject.Forms.Main = Nothing
     End Sub
 

@@ -10,12 +10,12 @@ runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.
 log=$(mktemp)
 set +e
 HOME=$(mktemp -d) MONO_IOMAP=all PATH="$PWD/stubs:$PATH" timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" \
-  mono "$runner" tests/bin/Debug/net48/SecureMessenger.Tests.dll -parallel none -noshadow "$@" 2>&1 | tee "$log"
+  mono "$runner" tests/bin/Debug/net48/SecureMessenger.Tests.dll -parallel none -noshadow -noappdomain "$@" 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 summary=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$log" | tail -1)
-if [ -n "$summary" ]; then
-  read -r total errors failed skipped <<<"$(echo "$summary" | tr -dc '0-9 ' | tr -s ' ')"
-  echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"
-fi
 rm -f "$log"
-exit $rc
+# Mono's finalizers may throw from disposed forms once the runner is done: the summary decides.
+[ -n "$summary" ] || { echo "no test summary (runner exit code $rc)"; exit 1; }
+read -r total errors failed skipped <<<"$(echo "$summary" | tr -dc '0-9 ' | tr -s ' ')"
+echo "$((total - failed - skipped)) passed, $((failed + errors)) failed, $skipped skipped"
+[ "$total" -gt 0 ] && [ $((failed + errors)) -eq 0 ]
