@@ -798,7 +798,6 @@ esta:
                     MsgBox(ex.Message)
                 End Try
 
-                DataGridViewContacts.Rows.Remove(DataGridViewContacts.CurrentRow)
                 DataGridViewContacts.Refresh()
                 For Each row In ContactsTable.Rows
                     If row("FName:") = tmp Then
@@ -811,7 +810,6 @@ esta:
             Else
                 If DataGridViewContacts.CurrentRow.DataBoundItem("Status:") = "Sent" Then
                     tmp = DataGridViewContacts.CurrentRow.DataBoundItem("Address:")
-                    DataGridViewContacts.Rows.Remove(DataGridViewContacts.CurrentRow)
                     DataGridViewContacts.Refresh()
                     For Each row In ContactsTable.Rows
 
@@ -844,7 +842,6 @@ esta:
                     MsgBox(ex.Message)
                     Exit Sub
                 End Try
-                EmailsGridView.Rows.Remove(dataGridRow)
                 For Each row In EmailsTable.Rows
                     If row("FName:") = tmp Then
                         EmailsTable.Rows.Remove(row)

@@ -11,14 +11,15 @@ Imports SecureMessenger
 Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Unexpected As New List(Of String)
-    Private ReadOnly answers As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly answers As New List(Of KeyValuePair(Of String, Action(Of Form)))
     Private ReadOnly handled As New HashSet(Of Form)
     Private ReadOnly work As New BlockingCollection(Of Action)
     Private ticker As System.Windows.Forms.Timer
-    Private waiting As New Dictionary(Of Form, Integer)
+    Private ReadOnly waiting As New Dictionary(Of Form, Integer)
     Private current As String
     Private mainShown As Boolean
     Private ReadOnly saved As New Dictionary(Of String, String())
+    Private ReadOnly folders As New Dictionary(Of String, String)
 
     Public Sub Run(ByVal body As Action)
         SyncLock work
@@ -57,19 +58,25 @@ Public Module Ui
 
     ''' <summary>The next dialog of type T that opens is answered by the action.</summary>
     Public Sub Answer(Of T As Form)(ByVal action As Action(Of T))
-        answers.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) action(CType(f, T))))
+        answers.Add(New KeyValuePair(Of String, Action(Of Form))(GetType(T).Name, Sub(f) action(CType(f, T))))
+    End Sub
+
+    ''' <summary>The next folder dialog that opens is answered with this folder.</summary>
+    Public Sub AnswerFolder(ByVal dialog As FolderBrowserDialog, ByVal folder As String)
+        dialog.SelectedPath = folder
+        answers.Add(New KeyValuePair(Of String, Action(Of Form))("DialogForm", Sub(f) f.DialogResult = DialogResult.OK))
     End Sub
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If Not f.Visible OrElse Not f.Modal OrElse handled.Contains(f) Then Continue For
+            If Not f.Visible OrElse Not f.Modal OrElse handled.Contains(f) OrElse TypeOf f Is ReceiveMSG Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 handled.Add(f)
                 Messages.Add(MessageText(f))
                 f.Close()
                 Continue For
             End If
-            Dim i As Integer = answers.FindIndex(Function(a) a.Key Is f.GetType())
+            Dim i As Integer = answers.FindIndex(Function(a) a.Key = f.GetType().Name)
             If i >= 0 Then
                 Dim action As Action(Of Form) = answers(i).Value
                 answers.RemoveAt(i)
@@ -114,13 +121,13 @@ Public Module Ui
     End Function
 
     Public Function WorkFolder(ByVal user As String) As String
-        Return Path.Combine(Environment.GetEnvironmentVariable("HOME"), user & "-work")
+        Return folders(user)
     End Function
 
     ''' <summary>
     ''' Closes the program if it runs, puts the user's settings in the registry (a new user gets
-    ''' the test mailbox, this machine's servers and a key made through CertificateData) and
-    ''' starts the program again.
+    ''' a new working folder, the test mailbox, this machine's servers and a key made through
+    ''' CertificateData) and starts the program again.
     ''' </summary>
     Public Sub Become(ByVal user As String, Optional ByVal fresh As Boolean = False, Optional ByVal makeKey As Boolean = True, Optional ByVal start As Boolean = True)
         If current IsNot Nothing Then saved(current) = Enumerable.Range(1, 14).Select(Function(i) RegistryOp.LoadFromreg(i)).ToArray()
@@ -134,6 +141,7 @@ Public Module Ui
             For i As Integer = 1 To 14
                 RegistryOp.SaveInreg("", i)
             Next
+            folders(user) = Path.Combine(Environment.GetEnvironmentVariable("HOME"), user & Now.Ticks)
             RegistryOp.SaveInreg(StrConv(user, VbStrConv.ProperCase) & " Tester", 2)
             RegistryOp.SaveInreg(Address(user), 3)
             RegistryOp.SaveInreg(Address(user), 4)
@@ -188,8 +196,9 @@ Public Module Ui
         SecureMessenger.My.MyProject.Forms.Main = Nothing
     End Sub
 
-    ''' <summary>Number of mails in a test mailbox, asked of the POP3 server.</summary>
-    Public Function MailCount(ByVal user As String, Optional ByVal deleteAll As Boolean = False) As Integer
+    ''' <summary>The mails in a test mailbox, as the POP3 server serves them; deleted on request.</summary>
+    Public Function Mails(ByVal user As String, Optional ByVal deleteAll As Boolean = False) As List(Of String)
+        Dim result As New List(Of String)
         Using client As New TcpClient("localhost", 110), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream())
             writer.AutoFlush = True
             reader.ReadLine()
@@ -197,26 +206,78 @@ Public Module Ui
             writer.Write("PASS " & user & "pw" & vbCrLf) : reader.ReadLine()
             writer.Write("STAT" & vbCrLf)
             Dim count As Integer = CInt(reader.ReadLine().Split(" "c)(1))
-            For i As Integer = 1 To If(deleteAll, count, 0)
-                writer.Write("DELE " & i & vbCrLf) : reader.ReadLine()
+            For i As Integer = 1 To count
+                writer.Write("RETR " & i & vbCrLf) : reader.ReadLine()
+                Dim text As New System.Text.StringBuilder
+                Dim line As String = reader.ReadLine()
+                While line <> "."
+                    text.AppendLine(line)
+                    line = reader.ReadLine()
+                End While
+                result.Add(text.ToString())
+                If deleteAll Then writer.Write("DELE " & i & vbCrLf) : reader.ReadLine()
             Next
             writer.Write("QUIT" & vbCrLf) : reader.ReadLine()
-            Return count
         End Using
+        Return result
     End Function
 
     ''' <summary>Waits until the mailbox holds at least count mails (delivery takes a moment).</summary>
-    Public Function WaitForMail(ByVal user As String, ByVal count As Integer) As Integer
-        Dim n As Integer = 0
+    Public Function WaitForMail(ByVal user As String, ByVal count As Integer) As List(Of String)
+        Dim found As List(Of String) = Nothing
         For i As Integer = 1 To 60
-            n = MailCount(user)
-            If n >= count Then Exit For
+            found = Mails(user)
+            If found.Count >= count Then Exit For
             Pause(250)
         Next
-        Return n
+        Return found
     End Function
 
     Public Sub EmptyMailbox(ByVal user As String)
-        MailCount(user, True)
+        Mails(user, True)
+    End Sub
+
+    ''' <summary>Makes the grid row whose first cell holds the text the current row.</summary>
+    Public Function SelectRow(ByVal grid As DataGridView, ByVal text As String) As DataGridViewRow
+        For Each row As DataGridViewRow In grid.Rows
+            If CStr(row.Cells(0).Value) = text Then
+                grid.CurrentCell = row.Cells(0)
+                row.Selected = True
+                Return row
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>A double-click on a cell's content, as the grid reports it.</summary>
+    Public Sub DoubleClick(ByVal grid As DataGridView, ByVal row As DataGridViewRow)
+        grid.GetType().GetMethod("OnCellContentDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(grid, {New DataGridViewCellEventArgs(0, row.Index)})
+    End Sub
+
+    ''' <summary>
+    ''' Two new users swap keys as the program does it: the first adds the second as a contact,
+    ''' the second's Send/Receive accepts the key and answers with its own, the first takes it.
+    ''' </summary>
+    Public Sub Pair(ByVal first As String, ByVal second As String, Optional ByVal seen As Action(Of Exchange) = Nothing)
+        Become(second, fresh:=True, start:=False)
+        Become(first, fresh:=True)
+        EmptyMailbox(first)
+        EmptyMailbox(second)
+        Answer(Of newcontact)(Sub(f)
+                                  f.Address.Text = Address(second)
+                                  f.OK_Button.PerformClick()
+                              End Sub)
+        MainForm.ButtonAdd.PerformClick()
+        WaitForMail(second, 1)
+        Become(second)
+        Answer(Of Exchange)(Sub(f)
+                                If seen IsNot Nothing Then seen(f)
+                                f.OK_Button.PerformClick()
+                            End Sub)
+        MainForm.ButtonSR.PerformClick()
+        WaitForMail(first, 1)
+        Become(first)
+        MainForm.ButtonSR.PerformClick()
     End Sub
 End Module
