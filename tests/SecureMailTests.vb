@@ -1,0 +1,213 @@
+Imports SecureMessenger
+
+Public Class SecureMailTests
+    Private Shared files() As String
+
+    ''' <summary>Alice and Bob hold each other's keys; Alice writes a note and attaches two files.</summary>
+    Private Shared Sub AliceSendsBobAMail(Optional ByVal byDoubleClick As Boolean = False)
+        Ui.Pair("alice", "bob")
+        Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "files" & Now.Ticks)
+        Directory.CreateDirectory(folder)
+        Dim data(150000) As Byte
+        Dim random As New Random(7)
+        random.NextBytes(data)
+        File.WriteAllBytes(folder & "/report.bin", data)
+        File.WriteAllText(folder & "/plan.txt", "Step 1" & vbCrLf & "Step 2")
+        files = {folder & "/report.bin", folder & "/plan.txt"}
+        Ui.Answer(Of NewMail)(Sub(f)
+                                  f.MailSubject.Text = "Quarterly report"
+                                  f.FilesList.Items.AddRange(files)
+                                  f.CreateDocument.PerformClick()
+                                  f.OK_Button.PerformClick()
+                              End Sub)
+        Ui.Answer(Of CreateTxt)(Sub(f)
+                                    f.TextBox1.Text = "Hello Bob, the figures are attached."
+                                    f.OK_Button.PerformClick()
+                                End Sub)
+        Dim row As DataGridViewRow = Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "bob@example.test")
+        If byDoubleClick Then Ui.DoubleClick(Ui.MainForm.DataGridViewContacts, row) Else Ui.MainForm.ButtonNew.PerformClick()
+        Ui.WaitForMail("bob", 1)
+    End Sub
+
+    ''' <summary>Bob's Send/Receive takes Alice's mail; it is made the current row.</summary>
+    Private Shared Sub BobReceives()
+        Ui.Become("bob")
+        Ui.MainForm.ButtonSR.PerformClick()
+        Ui.SelectRow(Ui.MainForm.EmailsGridView, "alice@example.test")
+    End Sub
+
+    Private Shared Function Read(ByVal open As Action) As String()
+        Dim seen() As String = Nothing
+        Ui.Answer(Of View)(Sub(f)
+                               seen = {f.TextNote.Text}.Concat(f.FilesList.Items.Cast(Of String)()).ToArray()
+                               f.OK_Button.PerformClick()
+                           End Sub)
+        open()
+        Return seen
+    End Function
+
+    <Fact>
+    Public Sub NewMail_GoesOutSignedAndEncryptedAndIsListedAsSent()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   Dim mail As String = Ui.Mails("bob")(0)
+                   Assert.Contains("Content-Type: application/pkcs7-mime;", mail)
+                   Assert.DoesNotContain("Quarterly report", mail)
+                   Assert.DoesNotContain("Hello Bob", mail)
+                   Dim sent As DataGridViewRow = Ui.SelectRow(Ui.MainForm.SentGridView, "bob@example.test")
+                   Assert.Equal({"Quarterly report", "Sent"}, {sent.Cells("Subject:").Value, sent.Cells("Status:").Value})
+                   Assert.Single(Directory.GetFiles(Ui.WorkFolder("alice") & "/outbox"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewMail_ByDoubleClickOnAContact_AndRefusedForAContactWithoutKey()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail(byDoubleClick:=True)
+                   Assert.Single(Ui.Mails("bob"))
+                   Ui.Answer(Of newcontact)(Sub(f)
+                                                f.Address.Text = "carol@example.test"
+                                                f.OK_Button.PerformClick()
+                                            End Sub)
+                   Ui.MainForm.ButtonAdd.PerformClick()
+                   Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "carol@example.test")
+                   Ui.MainForm.ButtonNew.PerformClick()
+                   Assert.Contains("Please, receive respond key from your contact person first", Ui.Messages)
+                   Ui.DoubleClick(Ui.MainForm.DataGridViewContacts, Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "carol@example.test"))
+                   Assert.Contains("You have not received a key from this contact", Ui.Messages)
+                   Assert.Empty(Ui.Unexpected)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Receive_DecryptsListsAndConfirmsDelivery()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   BobReceives()
+                   Dim received As DataGridViewRow = Ui.SelectRow(Ui.MainForm.EmailsGridView, "alice@example.test")
+                   Assert.Equal({"Quarterly report", "Decrypted"}, {received.Cells("Subject:").Value, received.Cells("Type:").Value})
+                   Assert.Single(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails", "*.eml"))
+                   Assert.Contains("Subject: Secure Messenger Delivery Confirmation, bob@example.test,", Ui.WaitForMail("alice", 1)(0))
+                   Ui.Become("alice")
+                   Ui.MainForm.ButtonSR.PerformClick()
+                   Assert.Equal("Delivered", Ui.SelectRow(Ui.MainForm.SentGridView, "bob@example.test").Cells("Status:").Value)
+                   Ui.StartMain()
+                   Assert.Equal("Delivered", Ui.SelectRow(Ui.MainForm.SentGridView, "bob@example.test").Cells("Status:").Value)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Read_ShowsTheNoteAndFilesAndOpensAChosenFile()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   BobReceives()
+                   Dim expected() As String = {"Hello Bob, the figures are attached.", "report.bin", "plan.txt"}
+                   Assert.Equal(expected, Read(Sub() Ui.MainForm.Button1.PerformClick()))
+                   Dim row As DataGridViewRow = Ui.SelectRow(Ui.MainForm.EmailsGridView, "alice@example.test")
+                   Assert.Equal(expected, Read(Sub() Ui.DoubleClick(Ui.MainForm.EmailsGridView, row)))
+                   Dim opened As String = ""
+                   Ui.Answer(Of View)(Sub(f)
+                                          f.FilesList.SelectedItem = "plan.txt"
+                                          f.OpenFile.PerformClick()
+                                          opened = File.ReadAllText(Main.tempfile)
+                                          f.OK_Button.PerformClick()
+                                      End Sub)
+                   Ui.MainForm.Button1.PerformClick()
+                   Assert.Equal("Step 1" & vbCrLf & "Step 2", opened)
+                   Assert.False(File.Exists(Main.tempfile))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAttachments_WritesTheFilesByteForByte()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   BobReceives()
+                   Dim target As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "saved" & Now.Ticks)
+                   Directory.CreateDirectory(target)
+                   Ui.AnswerFolder(Ui.MainForm.FolderBrowserDialog1, target)
+                   Ui.MainForm.Button2.PerformClick()
+                   Assert.Equal(File.ReadAllBytes(files(0)), File.ReadAllBytes(target & "/report.bin"))
+                   Assert.Equal(File.ReadAllBytes(files(1)), File.ReadAllBytes(target & "/plan.txt"))
+                   Assert.Equal("Hello Bob, the figures are attached.", File.ReadAllText(target & "/temp.txt"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Reply_QuotesTheNoteAndReachesTheSender()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   BobReceives()
+                   Ui.EmptyMailbox("alice")
+                   Dim compose() As String = Nothing
+                   Ui.Answer(Of NewMail)(Sub(f)
+                                             compose = {f.MailSubject.Text, f.CreateDocument.Text, f.ToAddress.Text}
+                                             f.CreateDocument.PerformClick()
+                                             f.OK_Button.PerformClick()
+                                         End Sub)
+                   Ui.Answer(Of CreateTxt)(Sub(f)
+                                               f.TextBox1.Text &= vbCrLf & "Thanks, Bob"
+                                               f.OK_Button.PerformClick()
+                                           End Sub)
+                   Ui.MainForm.ReplyBut.PerformClick()
+                   Assert.Equal({"RE: Quarterly report", "REPLY", "alice@example.test"}, compose)
+                   Ui.WaitForMail("alice", 1)
+                   Ui.Become("alice")
+                   Ui.MainForm.ButtonSR.PerformClick()
+                   Dim row As DataGridViewRow = Ui.SelectRow(Ui.MainForm.EmailsGridView, "bob@example.test")
+                   Assert.Equal("RE: Quarterly report", row.Cells("Subject:").Value)
+                   Assert.Equal({"Hello Bob, the figures are attached." & vbCrLf & "Thanks, Bob"}, Read(Sub() Ui.MainForm.Button1.PerformClick()))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SentMail_OpensForItsSenderAndIsResent()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   Ui.SelectRow(Ui.MainForm.SentGridView, "bob@example.test")
+                   Assert.Equal({"Hello Bob, the figures are attached.", "report.bin", "plan.txt"}, Read(Sub() Ui.MainForm.Button3.PerformClick()))
+                   Ui.MainForm.ButtonResent.PerformClick()
+                   Ui.WaitForMail("bob", 2)
+                   BobReceives()
+                   Assert.Equal(2, Ui.MainForm.EmailsGridView.Rows.Count)
+                   Assert.All(Ui.MainForm.EmailsGridView.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal("Quarterly report", r.Cells("Subject:").Value))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteMail_AndResetDataFilesRebuildsTheLists()
+        Ui.Run(Sub()
+                   AliceSendsBobAMail()
+                   BobReceives()
+                   Ui.MainForm.ResetDataFilesToolStripMenuItem.PerformClick()
+                   Assert.Equal("Quarterly report", Ui.SelectRow(Ui.MainForm.EmailsGridView, "alice@example.test").Cells("Subject:").Value)
+                   Assert.Equal("OK", Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "alice@example.test").Cells("Status:").Value)
+                   Ui.MainForm.ButtonDelete.PerformClick()
+                   Assert.Empty(Ui.MainForm.EmailsGridView.Rows)
+                   Assert.Empty(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails"))
+                   Ui.StartMain()
+                   Assert.Empty(Ui.MainForm.EmailsGridView.Rows)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AMailThatIsNoEncryptedStructure_IsReportedAndDeletedOnOK()
+        Ui.Run(Sub()
+                   Ui.Pair("alice", "bob")
+                   Main.Myemail = New Email With {._From = "alice@example.test", ._To = "bob@example.test", ._Subject = "Broken",
+                                                  ._Date = Format(Now, "d MMM yyyy HH:mm:ss"), ._CC = "", ._Received = "", ._AttachmentName = "",
+                                                  ._AttachmentBody = System.Text.Encoding.ASCII.GetBytes("This is no S/MIME body!" & vbCrLf)}
+                   Assert.True(SMTP.SendMyemail(Main.Myemail))
+                   Ui.WaitForMail("bob", 1)
+                   Dim warning As String = ""
+                   Ui.Answer(Of ATTENTION)(Sub(f)
+                                               warning = f.Label1.Text & f.Label4.Text
+                                               f.OK_Button.PerformClick()
+                                           End Sub)
+                   BobReceives()
+                   Assert.StartsWith("Wrong encrypted structure in email File - ", warning)
+                   Assert.Empty(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails"))
+                   Assert.Empty(Ui.MainForm.EmailsGridView.Rows)
+               End Sub)
+    End Sub
+End Class
