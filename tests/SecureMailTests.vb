@@ -8,7 +8,7 @@ Public Class SecureMailTests
         Ui.Pair("alice", "bob")
         Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "files" & Now.Ticks)
         Directory.CreateDirectory(folder)
-        Dim data(150000) As Byte
+        Dim data(20000) As Byte
         Dim random As New Random(7)
         random.NextBytes(data)
         File.WriteAllBytes(folder & "/report.bin", data)

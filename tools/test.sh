@@ -9,7 +9,10 @@ mkdir -p "/opt/Common Files"
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net452/xunit.console.exe)
 log=$(mktemp)
 set +e
-HOME=$(mktemp -d) MONO_IOMAP=all PATH="$PWD/stubs:$PATH" timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" \
+home=$(mktemp -d)
+# No sound card here: without ALSA's null device each system sound holds a pool thread for good.
+echo 'pcm.!default { type null }' > "$home/.asoundrc"
+HOME=$home MONO_IOMAP=all PATH="$PWD/stubs:$PATH" timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" \
   mono "$runner" tests/bin/Debug/net48/SecureMessenger.Tests.dll -parallel none -noshadow -noappdomain "$@" 2>&1 | tee "$log"
 rc=${PIPESTATUS[0]}
 summary=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' "$log" | tail -1)
