@@ -44,7 +44,7 @@ Public Module Ui
                      done.Set()
                  End Sub)
         done.Wait()
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        If failure IsNot Nothing Then Throw New Exception(failure.Message & " (messages: " & String.Join(" | ", Messages) & "; unanswered: " & String.Join(", ", Unexpected) & ")", failure)
     End Sub
 
     Private Sub Loop_()
@@ -225,7 +225,7 @@ Public Module Ui
     ''' <summary>Waits until the mailbox holds at least count mails (delivery takes a moment).</summary>
     Public Function WaitForMail(ByVal user As String, ByVal count As Integer) As List(Of String)
         Dim found As List(Of String) = Nothing
-        For i As Integer = 1 To 60
+        For i As Integer = 1 To 240
             found = Mails(user)
             If found.Count >= count Then Exit For
             Pause(250)
@@ -233,7 +233,17 @@ Public Module Ui
         Return found
     End Function
 
+    ''' <summary>Empties a test mailbox once the SMTP server has delivered all it holds.</summary>
     Public Sub EmptyMailbox(ByVal user As String)
+        ' A mail an earlier step sent and nobody waited for (a delivery confirmation, say) would
+        ' otherwise land after this, and be counted as the mail a later step waits for.
+        For i As Integer = 1 To 240
+            Dim queue As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("postqueue", "-j") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim queued As String = queue.StandardOutput.ReadToEnd()
+            queue.WaitForExit()
+            If queued.Trim() = "" Then Exit For
+            Pause(250)
+        Next
         Mails(user, True)
     End Sub
 
