@@ -72,6 +72,7 @@ Module MakeCert
             For Each cert As X509Certificate2 In Mystore.Certificates
                 If cert.SubjectName.Name = subjname Then
                     Dim bin As Byte() = cert.Export(X509ContentType.Pfx, RegistryOp.LoadFromreg(10))
+                    My.Computer.FileSystem.CreateDirectory(Main.Tempfolder)
                     My.Computer.FileSystem.WriteAllBytes(Main.Tempfolder + "myKey.pfx", bin, False)
                     RegistryOp.SaveInreg(cert.Thumbprint, 1)
                     Exit For

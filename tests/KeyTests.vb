@@ -43,11 +43,14 @@ Public Class KeyTests
         Ui.Run(Sub()
                    Ui.Become("dave", fresh:=True, start:=False)
                    Dim thumbprint As String = RegistryOp.LoadFromreg(1)
-                   File.Delete(Ui.WorkFolder("dave") & "/temp/myKey.pfx")
+                   ' A working folder whose own folders the program has not made yet.
+                   Dim folder As String = Ui.WorkFolder("dave") & "-chosen"
+                   RegistryOp.SaveInreg(folder, 6)
                    RegistryOp.SaveInreg("new", 1)
                    Ui.StartMain()
+                   Assert.True(Ui.MainForm.Visible)
                    Assert.Equal(thumbprint, RegistryOp.LoadFromreg(1))
-                   Assert.True(New X509Certificate2(Ui.WorkFolder("dave") & "/temp/myKey.pfx", "davekey").HasPrivateKey)
+                   Assert.True(New X509Certificate2(folder & "/temp/myKey.pfx", "davekey").HasPrivateKey)
                End Sub)
     End Sub
 
