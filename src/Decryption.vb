@@ -40,7 +40,11 @@ Module Decryption
 
             ' Lets decrypt the message
             i = myenvlp.Certificates.Count
-            subj = myenvlp.RecipientInfos(0).RecipientIdentifier.Value
+            ' The mail is encrypted for its recipient and its sender: name the recipient's key.
+            For Each recipient As RecipientInfo In myenvlp.RecipientInfos
+                subj = recipient.RecipientIdentifier.Value
+                If subj.IssuerName.Contains("E=" & RegistryOp.LoadFromreg(3)) Then Exit For
+            Next
             signerinfo.SThumbprint = "Not available"
             tmp = subj.IssuerName
             myenvlp.Decrypt(New System.Security.Cryptography.X509Certificates.X509Certificate2Collection(MakeCert.GetCertificate(RegistryOp.LoadFromreg(1))))

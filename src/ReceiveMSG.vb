@@ -127,6 +127,8 @@ Public Class ReceiveMSG
 
                                 Try
                                     My.Computer.FileSystem.RenameFile(Main.SentFolder & test & ".eml", test & "D.eml")
+                                    Main.SentTable.Clear()
+                                    Main.UpdateSentTable()
                                     Main.SentTable.WriteXml(Main.SentEmailsXML)
                                     Main.SentGridView.Update()
                                 Catch ex As Exception
