@@ -3,6 +3,20 @@ Imports SecureMessenger
 Public Class SecureMailTests
     Private Shared files() As String
 
+    ''' <summary>The next NewMail is answered with the subject, the files and a note written in CreateTxt.</summary>
+    Private Shared Sub Compose(ByVal subject As String, ByVal note As String, ByVal attachments() As String)
+        Ui.Answer(Of NewMail)(Sub(f)
+                                  f.MailSubject.Text = subject
+                                  f.FilesList.Items.AddRange(attachments)
+                                  f.CreateDocument.PerformClick()
+                                  f.OK_Button.PerformClick()
+                              End Sub)
+        Ui.Answer(Of CreateTxt)(Sub(f)
+                                    f.TextBox1.Text = note
+                                    f.OK_Button.PerformClick()
+                                End Sub)
+    End Sub
+
     ''' <summary>Alice and Bob hold each other's keys; Alice writes a note and attaches two files.</summary>
     Private Shared Sub AliceSendsBobAMail(Optional ByVal byDoubleClick As Boolean = False)
         Ui.Pair("alice", "bob")
@@ -14,16 +28,7 @@ Public Class SecureMailTests
         File.WriteAllBytes(folder & "/report.bin", data)
         File.WriteAllText(folder & "/plan.txt", "Step 1" & vbCrLf & "Step 2")
         files = {folder & "/report.bin", folder & "/plan.txt"}
-        Ui.Answer(Of NewMail)(Sub(f)
-                                  f.MailSubject.Text = "Quarterly report"
-                                  f.FilesList.Items.AddRange(files)
-                                  f.CreateDocument.PerformClick()
-                                  f.OK_Button.PerformClick()
-                              End Sub)
-        Ui.Answer(Of CreateTxt)(Sub(f)
-                                    f.TextBox1.Text = "Hello Bob, the figures are attached."
-                                    f.OK_Button.PerformClick()
-                                End Sub)
+        Compose("Quarterly report", "Hello Bob, the figures are attached.", files)
         Dim row As DataGridViewRow = Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "bob@example.test")
         If byDoubleClick Then Ui.DoubleClick(Ui.MainForm.DataGridViewContacts, row) Else Ui.MainForm.ButtonNew.PerformClick()
         Ui.WaitForMail("bob", 1)
@@ -187,15 +192,7 @@ Public Class SecureMailTests
         Ui.Run(Sub()
                    Ui.Pair("alice", "bob")
                    Ui.Become("bob")
-                   Ui.Answer(Of NewMail)(Sub(f)
-                                             f.MailSubject.Text = "Plans"
-                                             f.CreateDocument.PerformClick()
-                                             f.OK_Button.PerformClick()
-                                         End Sub)
-                   Ui.Answer(Of CreateTxt)(Sub(f)
-                                               f.TextBox1.Text = "Hello Alice"
-                                               f.OK_Button.PerformClick()
-                                           End Sub)
+                   Compose("Plans", "Hello Alice", New String() {})
                    Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "alice@example.test")
                    Ui.MainForm.ButtonNew.PerformClick()
                    Ui.WaitForMail("alice", 1)
