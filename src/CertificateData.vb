@@ -23,7 +23,7 @@ Public Class CertificateData
         subjname = "CN=" & TextBoxName.Text + ", OU=" & TextBoxCompany.Text + ", O=" & TextBoxCompany.Text + ", L=" _
                  & TextBoxCity.Text + ", S=" + TextBoxState.Text + ", C=" + TextBoxCountry.Text + ", E=" + TextBoxmail.Text
 
-        sname = "-r -pe -$ individual -n " + Chr(34) & subjname.Replace(Chr(34), "") & Chr(34) + " -b 01/01/2006 -e 01/01/2014 -sky exchange -l www.cyrevan.com.au -ss my"
+        sname = "-r -pe -$ individual -n " + Chr(34) & subjname.Replace(Chr(34), "") & Chr(34) + " -b 01/01/2006 -e " & Now.AddYears(8).ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & " -sky exchange -l www.cyrevan.com.au -ss my"
 
         Try
             Runcertmaker(sname)
@@ -49,7 +49,7 @@ Public Class CertificateData
             "            was created SUCCESSFULLY")
         Application.DoEvents()
         System.Threading.Thread.Sleep(1000)
-        Dim i, a, b As Byte
+        Dim i, a, b As Integer
         Dim helpf As ATTENTION
         For a = 1 To 5
             Try
@@ -70,7 +70,7 @@ Public Class CertificateData
             Catch exc As Exception
                 Continue For
             End Try
-            Exit For
+            If RegistryOp.LoadFromreg(1) <> "new" Then Exit For
         Next
         If a > 5 Then
             helpf = New ATTENTION
@@ -86,7 +86,7 @@ Public Class CertificateData
         myProcess = New ProcessStartInfo("makecert.exe")
         myProcess.WindowStyle = ProcessWindowStyle.Hidden
         myProcess.Arguments = arguments
-        Process.Start(myProcess)
+        Process.Start(myProcess).WaitForExit()
     End Sub
 
     Private Sub CertificateData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -108,8 +108,8 @@ Module Decryption
 
                 splittmp = Split(tmp, ",")
                 For Each tmp1 In splittmp
-                    If tmp1.Substring(0, 3) = "CN=" Then signerinfo.Sname = Trim(tmp1.Substring(3, tmp1.Length - 3))
-                    Select Case tmp1.Substring(0, 3)
+                    If Left(tmp1, 3) = "CN=" Then signerinfo.Sname = Trim(tmp1.Substring(3, tmp1.Length - 3))
+                    Select Case Left(tmp1, 3)
                         Case " O="
                             signerinfo.Scompany = Trim(tmp1.Substring(3, tmp1.Length - 3))
                         Case " L="

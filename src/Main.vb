@@ -253,7 +253,11 @@ esta:
                         Dim newDocRecord As DataRow = EmailsTable.NewRow
                         newDocRecord("From:") = mainmail._From
                         newDocRecord("Subject:") = mainmail._Subject
-                        newDocRecord("Received:") = CDate(mainmail._Received)
+                        Try
+                            newDocRecord("Received:") = CDate(mainmail._Received)
+                        Catch ex As Exception
+                            newDocRecord("Received:") = Format(Now(), "d MMM yyyy HH:mm:ss")
+                        End Try
                         newDocRecord("Size:") = "Unknown"
                         newDocRecord("Type:") = "Encrypted"
                         newDocRecord("FName:") = File.FullName
@@ -1111,6 +1115,11 @@ esta:
                         Exit For
                     End If
                 Next
+                If j = ContactsTable.Rows.Count Then
+                    MsgBox("Please, add a contact first")
+                    Timer1.Start()
+                    Exit Sub
+                End If
                 Dim dlg As New NewMail
                 dlg.CreateDocument.Text = "REPLY"
                 dlg.Text = "Reply Email"
@@ -1149,8 +1158,8 @@ esta:
                             Loop
                             bw.Close()
                             fs.Close()
-                            zipinput.Close()
                         End If
+                        zipinput.Close()
                     End If
                 End If
                 dlg.ShowDialog()
@@ -1161,6 +1170,8 @@ esta:
                         compressData.ZIP(NewMail.astrFileNames, TempZip)
                         Refresh()
                         Encryption.Encryptemail(Myemail, Scert, Rcert)
+                        Dim tmp As New Simple3Des(Myemail._From)
+                        Myemail._Subject = tmp.EncryptData(Myemail._Subject)
                         res = SMTP.SendMyemail(Myemail)
                         If Not res Then MsgBox("Please verify your SMTP settings, message has not been sent")
                     Catch expt As Exception

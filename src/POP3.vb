@@ -171,6 +171,7 @@ Module POP3
             strR = Main.RdStrm.ReadLine
         Catch excp As InvalidOperationException
             MsgBox("Message Retrival Failed: " & vbCrLf & Err.ToString)
+            x.Close()
             GetMessage = False
             Exit Function
         End Try
@@ -189,6 +190,7 @@ Module POP3
             Dim Line, Percentage, space As Single
             space = CSng(103 / i)
             strR = Main.RdStrm.ReadLine  'read email line by line
+            x.WriteLine(strR)
             Line = strR.Length
             Main.ProgBar1.Value = 0
             Main.StatusLabel1.Text = "0 Kb."
@@ -224,6 +226,8 @@ Module POP3
                 Main.ProgBar1.Value = 0
                 x.Close()
             End Try
+        Else
+            x.Close()
         End If
     End Function
 
@@ -235,6 +239,7 @@ Module POP3
             body = getencryptedbody(file)
             If body Is Nothing Then Return tmp  'if could not retrieve email structure then exit
             buf = DecryptMsg(body, res)
+            If buf Is Nothing Then Return tmp
             Return System.Text.Encoding.ASCII.GetString(buf)
         End If
         Return ""
@@ -367,6 +372,7 @@ Module POP3
 
             End If
             GetEmailStructure._CC = "Structure"
+            Exit Function
         End If
 
         For i = 0 To buf.Length - 5
@@ -677,13 +683,13 @@ Module POP3
             Dim tmpfile2 As String
             Dim S1 As String
             FNR = Main.ReceivedEmailsFolder & "F="
-            tmp = EmailH._From
+            tmp = EmailH._From.Replace("/", "_").Replace("\", "_")
             FNR = FNR & tmp
             tmp = ""
             Dim X As Char
             For Each X In EmailH._Date
                 If X <> " " Then
-                    If X = ":" Or X = "." Then X = "-"
+                    If X = ":" Or X = "." Or X = "/" Or X = "\" Then X = "-"
                     tmp = tmp & X 'convert date to file name
                 End If
             Next
@@ -692,7 +698,8 @@ Module POP3
             Dim wr As New StreamWriter(FNR, False) ' rename file
             Try
                 S1 = rd.ReadLine
-                Do Until Count = 2
+                wr.WriteLine(S1)
+                Do Until Count = 2 Or S1 Is Nothing
                     FN = S1
                     S1 = rd.ReadLine
                     If FN = "" And Not S1 = "" Then Count += 1

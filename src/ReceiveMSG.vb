@@ -81,6 +81,7 @@ Public Class ReceiveMSG
                 POP3.POPQuit()
 
                 pb = pb + stp
+                If pb > 100 Then pb = 100
                 ProgressBar1.Value = Int(pb)
                 ProgressBar1.Refresh()
                 Application.DoEvents()
@@ -132,7 +133,7 @@ Public Class ReceiveMSG
                                     Main.SentTable.WriteXml(Main.SentEmailsXML)
                                     Main.SentGridView.Update()
                                 Catch ex As Exception
-
+                                    MsgBox(ex.Message)
                                 End Try
                                 GoTo L0
                             End If
@@ -274,6 +275,12 @@ L0:             Application.DoEvents()
 
                 'This block checks the server for more messages
                 messages1 = POP3.connect()
+                ' Without a forward address the mail was not deleted above: it has been dealt with, delete it now.
+                If RegistryOp.LoadFromreg(11) = "" And messages1 > 0 Then
+                    POP3.DeleteMessage(messCount)
+                    POP3.POPQuit()
+                    messages1 = POP3.connect()
+                End If
             Loop Until messages1 = 0
 
             'After loop is finished and server has no more messages to be downloaded 
@@ -338,7 +345,12 @@ L0:             Application.DoEvents()
         If Not Main.ReceivedKeyExist(ClientCert) Then
             Dim frm As New Exchange
             keyinfo = MakeCert.keyinfo(ClientCert)
-            If EmailH._Subject.Substring(62, EmailH._Subject.Length - 62) <> "Don't Reply" Then
+            ' Taken without asking only as the answer to this user's own request: a contact still "Sent", sending its own key.
+            Dim asked As Boolean = False
+            For j = 0 To Main.ContactsTable.Rows.Count - 1
+                If LCase(Main.ContactsTable.Rows(j)(0)) = LCase(EmailH._From) And Main.ContactsTable.Rows(j)("Status:") = "Sent" Then asked = (LCase(keyinfo.Semail) = LCase(EmailH._From))
+            Next
+            If EmailH._Subject.Substring(62, EmailH._Subject.Length - 62) <> "Don't Reply" Or Not asked Then
                 frm.Label1.Text &= " " & EmailH._From
                 frm.Label5.Text = "Name: " & keyinfo.Sname
                 frm.Label6.Text = "Company: " & keyinfo.Scompany

@@ -40,8 +40,11 @@ Module RegistryOp
             regvalue = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\SecureMessenger", regname, Nothing)
             Return decryptinfo(regvalue.ToString)
         Catch ex As Exception
-            ' no savedname default value - CREATE IT
-            My.Computer.Registry.CurrentUser.CreateSubKey("SecureMessenger")
+            ' no savedname default value - CREATE IT (only where there are no settings yet)
+            Using key As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("SecureMessenger")
+                If key IsNot Nothing Then Return ""
+            End Using
+            My.Computer.Registry.CurrentUser.CreateSubKey("SecureMessenger").Close()
             SaveInreg("", 1)
             SaveInreg("", 2)
             SaveInreg("", 3)

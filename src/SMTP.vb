@@ -60,7 +60,9 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        iii = RdStrm.Read(ccc, 0, 1024)
+        Do While Mid(resp, 4, 1) = "-"
+            resp = RdStrm.ReadLine()
+        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
@@ -110,6 +112,13 @@ Module SMTP
         End If
 
         resp = sendSMTP("DATA")
+        If resp.Substring(0, 3) <> "354" Then
+            MsgBox("Message refused: " & resp)
+            resp = sendSMTP("QUIT")
+            RdStrm.Close()
+            NetStrm.Close()
+            Return vbFalse
+        End If
 
         pb = 0
         Main.ProgBar1.Value = 0
@@ -151,7 +160,7 @@ Module SMTP
 
                 Application.DoEvents()
 
-                If tt <> pb Then
+                If tt <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = Int(offset / 1024) & " Kb. Sent"
                     Main.StatusStrip1.Refresh()
                     Thread.Sleep(0)
@@ -163,6 +172,7 @@ Module SMTP
             Main.ProgBar1.Value = 0
 
             resp = sendSMTP(vbCrLf & vbCrLf & ".")
+            If resp.Substring(0, 3) <> "250" Then Throw New Exception("Message refused: " & resp)
             temp = getuniquename(myemail)
 
             headerswithattachment &= vbCrLf
@@ -171,7 +181,10 @@ Module SMTP
             MsgBox(ex.Message)
             Main.StatusLabel1.Text = "Communication Error"
             Main.ProgBar1.Value = 0
-            resp = sendSMTP("QUIT")
+            Try
+                resp = sendSMTP("QUIT")
+            Catch
+            End Try
             RdStrm.Close()
             NetStrm.Close()
             Return vbFalse
@@ -235,7 +248,9 @@ Module SMTP
             End If
 
             resp = sendSMTP("EHLO " & My.Computer.Name)
-            iii = RdStrm.Read(ccc, 0, 1024)
+            Do While Mid(resp, 4, 1) = "-"
+                resp = RdStrm.ReadLine()
+            Loop
             'ESMTP ----------------------------
             If RegistryOp.LoadFromreg(12) = "1" Then
                 resp = sendSMTP("AUTH LOGIN")
@@ -285,6 +300,7 @@ Module SMTP
             End If
 
             resp = sendSMTP("DATA")
+            If resp.Substring(0, 3) <> "354" Then Throw New Exception("Message refused: " & resp)
 
             Dim headers As String = "MIME-Version: 1.0" & vbCrLf & _
                 "Content-Type: text/plain;" & vbCrLf & _
@@ -297,13 +313,17 @@ Module SMTP
 
             Dim content As String = (headers & message).Replace(vbLf & ".", vbLf & "..")
             resp = sendSMTP(content & vbCrLf & vbCrLf & vbCrLf & ".")
+            If resp.Substring(0, 3) <> "250" Then Throw New Exception("Message refused: " & resp)
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
             Return vbTrue
 
         Catch ex As Exception
-            resp = sendSMTP("QUIT")
+            Try
+                resp = sendSMTP("QUIT")
+            Catch
+            End Try
             RdStrm.Close()
             NetStrm.Close()
             MsgBox(ex.Message)
@@ -336,7 +356,9 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        iii = RdStrm.Read(ccc, 0, 1024)
+        Do While Mid(resp, 4, 1) = "-"
+            resp = RdStrm.ReadLine()
+        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
@@ -386,13 +408,20 @@ Module SMTP
         End If
 
         resp = sendSMTP("DATA")
+        If resp.Substring(0, 3) <> "354" Then
+            MsgBox("Message refused: " & resp)
+            resp = sendSMTP("QUIT")
+            RdStrm.Close()
+            NetStrm.Close()
+            Return vbFalse
+        End If
 
         Dim HeaderForEmailBody As String = ""
 
         HeaderForEmailBody = "From: " & "<" & from & ">" & vbCrLf _
             & "To: " & "<" & rcpt & ">" & vbCrLf _
             & "Subject: " & StripLineBreaks(myemail._Subject) & vbCrLf _
-            & "Date: " & Format(Now, "d MMM yyyy HH:mm:ss")
+            & "Date: " & Format(Now, "d MMM yyyy HH:mm:ss") & vbCrLf
 
         temp = HeaderForEmailBody
 
@@ -421,7 +450,7 @@ Module SMTP
                 If pb > 100 Then pb = 100
                 Main.ProgBar1.Value = pb
                 Application.DoEvents()
-                If tt <> pb Then
+                If tt <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = Int(offset / 1024) & " Kb. Forwarded"
                     Main.StatusStrip1.Refresh()
                     Thread.Sleep(0)
@@ -432,7 +461,7 @@ Module SMTP
             Main.ProgBar1.Value = 0
 
             resp = sendSMTP(vbCrLf & vbCrLf & ".")
-
+            If resp.Substring(0, 3) <> "250" Then Throw New Exception("Message refused: " & resp)
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
@@ -440,7 +469,10 @@ Module SMTP
             MsgBox(ex.Message)
             Main.StatusLabel1.Text = "Communication Error"
             Main.ProgBar1.Value = 0
-            resp = sendSMTP("QUIT")
+            Try
+                resp = sendSMTP("QUIT")
+            Catch
+            End Try
             RdStrm.Close()
             NetStrm.Close()
             Return vbFalse
@@ -475,7 +507,9 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        iii = RdStrm.Read(ccc, 0, 1024)
+        Do While Mid(resp, 4, 1) = "-"
+            resp = RdStrm.ReadLine()
+        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
@@ -525,10 +559,17 @@ Module SMTP
         End If
 
         resp = sendSMTP("DATA")
+        If resp.Substring(0, 3) <> "354" Then
+            MsgBox("Message refused: " & resp)
+            resp = sendSMTP("QUIT")
+            RdStrm.Close()
+            NetStrm.Close()
+            Return vbFalse
+        End If
 
         Dim body As String
         Dim headerswithattachment As String = "MIME-Version: 1.0" & vbCrLf & _
-            "Content-Type: application/x-x509-ca-cert" & vbCrLf & _
+            "Content-Type: application/x-x509-ca-cert;" & vbCrLf & _
             "        name=" & """key.cer""" & vbCrLf & _
             "Content-Transfer-Encoding: base64" & vbCrLf & _
             "Content-Disposition: attachment;" & vbCrLf & _
@@ -568,7 +609,7 @@ Module SMTP
                 Main.ProgBar1.Value = pb
                 Application.DoEvents()
 
-                If tt <> pb Then
+                If tt <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = offset & "bytes of the Key Sent"
                     Main.StatusStrip1.Refresh()
                 End If
@@ -578,6 +619,7 @@ Module SMTP
             Main.ProgBar1.Value = 0
 
             resp = sendSMTP(vbCrLf & vbCrLf & ".")
+            If resp.Substring(0, 3) <> "250" Then Throw New Exception("Message refused: " & resp)
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
@@ -587,7 +629,10 @@ Module SMTP
             MsgBox(ex.Message)
             Main.StatusLabel1.Text = "Communication Error"
             Main.ProgBar1.Value = 0
-            resp = sendSMTP("QUIT")
+            Try
+                resp = sendSMTP("QUIT")
+            Catch
+            End Try
             RdStrm.Close()
             NetStrm.Close()
             Return vbFalse

@@ -18,6 +18,7 @@ Public Class Selectcertificate
             RegistryOp.SaveInreg(Scert.Thumbprint, 1)
             RegistryOp.SaveInreg(Scert.SubjectName.Name, 9)
             RegistryOp.SaveInreg("", 10)
+            MakeCert.Mystore.Close()
         Else
             MsgBox("You did not select certificate")
         End If
@@ -116,12 +117,17 @@ Public Class Selectcertificate
             TextBox1.AppendText(exfo & vbCrLf)
         Next
 
-        ' Extract the public key
-        Dim xml As String = cert.PublicKey.Key.ToXmlString(False)
-        TextBox1.AppendText(vbCrLf & "======== Public Key ========" & vbCrLf & xml & vbCrLf)
-        TextBox1.AppendText("Siganture Alorithm: " + cert.PublicKey.Key.SignatureAlgorithm + vbCrLf)
-        TextBox1.AppendText("Exchange Alorithm: " + cert.PublicKey.Key.KeyExchangeAlgorithm + vbCrLf)
-        TextBox1.AppendText("Key size: " + cert.PublicKey.Key.KeySize.ToString() + vbCrLf)
+        ' Extract the public key (a key of another kind than RSA or DSA is left out)
+        Dim xml As String
+        Try
+            xml = cert.PublicKey.Key.ToXmlString(False)
+            TextBox1.AppendText(vbCrLf & "======== Public Key ========" & vbCrLf & xml & vbCrLf)
+            TextBox1.AppendText("Siganture Alorithm: " + cert.PublicKey.Key.SignatureAlgorithm + vbCrLf)
+            TextBox1.AppendText("Exchange Alorithm: " + cert.PublicKey.Key.KeyExchangeAlgorithm + vbCrLf)
+            TextBox1.AppendText("Key size: " + cert.PublicKey.Key.KeySize.ToString() + vbCrLf)
+        Catch ex As Exception
+
+        End Try
         'extract private key
         Try
             ' ToXmlString(False) exports only public parameters. If the certificate has no usable

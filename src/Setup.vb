@@ -65,7 +65,7 @@ Public Class Setup
             dirname = FolderBrowserDialog1.SelectedPath
             Dim pathnamewf As String = System.IO.Path.GetDirectoryName(dirname)
         Else
-            dirname = ""
+            Exit Sub
         End If
 
         RegistryOp.SaveInreg(dirname, 6)
@@ -130,7 +130,7 @@ Public Class Setup
             Exit Sub
         End Try
 
-        If serverresp.Substring(0, 3) <> "220" Then
+        If Strings.Left(serverresp, 3) <> "220" Then
             Testresult &= "ERROR: Invalid SMTP server address"
             InfoText.Text = Testresult & vbCrLf & "---------------------" & vbCrLf & serverresp
         Else
@@ -239,7 +239,7 @@ Public Class Setup
 
         serverresp = streamresp.ReadLine
 
-        If serverresp.Substring(0, 3) <> "+OK" Then
+        If Strings.Left(serverresp, 3) <> "+OK" Then
 
             InfoText.Text = vbCrLf & "ERROR: Invalid POP server: " & serverresp & vbCrLf
 

@@ -24,7 +24,7 @@ Public NotInheritable Class Simple3Des
         Return Convert.ToBase64String(encryptor.TransformFinalBlock(plainBytes, 0, plainBytes.Length))
     End Function
 
-    ' Text that is not this key's cipher text (a plain "RE: ..." subject) comes back unchanged.
+    ' Text that is not this key's cipher text (a plain subject) comes back unchanged.
     Public Function DecryptData(ByVal encryptedtext As String) As String
         Try
             Dim encryptedBytes As Byte() = Convert.FromBase64String(encryptedtext)

@@ -78,7 +78,7 @@ Module compressData
         strmZipOutputStream.SetLevel(9)
 
         pb = 0
-        stp = 100 / (astrFileNames.Length) - 1
+        stp = 100 / (astrFileNames.Length)
         ZIPProress.ProgressBar1.Value = Int(pb)
         ZIPProress.Show()
         System.Windows.Forms.Application.DoEvents()
@@ -129,11 +129,13 @@ Module compressData
                     ' Write the file.
                     strmZipOutputStream.Write(abyBuffer, 0, abyBuffer.Length)
                 Catch ex As Exception
+                    If strmFile IsNot Nothing Then strmFile.Close()
                     MsgBox(ex.Message)
                 End Try
 
 
             End If
+            i += 1
 
         Next
 

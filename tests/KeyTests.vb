@@ -23,11 +23,11 @@ Public Class KeyTests
                                                      f.OK_Button.PerformClick()
                                                  End Sub)
                    Ui.StartMain()
-                   Ui.WaitForKey()
                    Assert.True(setupShown)
                    Assert.Contains("Your security certificate with public & private keys" & vbCrLf & "            was created SUCCESSFULLY", Ui.Messages)
                    Dim cert As X509Certificate2 = StoreCert(RegistryOp.LoadFromreg(1))
                    Assert.True(cert.HasPrivateKey)
+                   Assert.True(cert.NotAfter > Now.AddYears(1))
                    Dim subject As String = "CN=Dave Tester, OU=Your Company, O=Your Company, L=Your City, S=STATE, C=AU, E=dave@example.test"
                    Assert.Equal(subject, cert.SubjectName.Name)
                    Assert.Equal(subject, RegistryOp.LoadFromreg(9))

@@ -25,6 +25,9 @@ Public Class MailTests
                    Assert.True(File.Exists(folder & "/temp/contacts.xml"))
                    Dim shown() As String = Nothing
                    Ui.Answer(Of Setup)(Sub(f)
+                                           ' A folder pick that is cancelled keeps the working folder.
+                                           Ui.AnswerFolder(f.FolderBrowserDialog1, folder & "-not", DialogResult.Cancel)
+                                           f.TargetDir.PerformClick()
                                            shown = {f.TextBoxName.Text, f.TextBoxemail.Text, f.TextBoxUserName.Text, f.TextBoxPassword.Text, f.TextBoxPOP3.Text,
                                                     f.TextBoxSMTP.Text, f.TextBoxForward.Text, f.CheckBox1.Checked.ToString, f.SMTPlogname.Text, f.SMTPlogpas.Text, f.Label6.Text}
                                            f.Cancel_Button.PerformClick()
@@ -32,6 +35,7 @@ Public Class MailTests
                    Ui.MainForm.SetupProgramToolStripMenuItem.PerformClick()
                    Assert.Equal({"Alice Q. Tester", "alice@example.test", "alice@example.test", "alicepw", "localhost", "localhost", "carol@example.test",
                                  "True", "alice@example.test", "alicepw", "Working Folder: " & folder}, shown)
+                   Assert.Equal(folder, RegistryOp.LoadFromreg(6))
                End Sub)
     End Sub
 
@@ -132,6 +136,21 @@ Public Class MailTests
                    Ui.MainForm.ButtonSR.PerformClick()
                    Assert.Equal(" The recipient alice@example.test is requesting that you to send him your public key again", asked)
                    Assert.Contains("Subject: Message contains KEY for Secure Messenger(www.product.example)Don't Reply", Ui.WaitForMail("alice", 1)(0))
+
+                   ' A key that answers no request of Alice's is shown to her before it is kept.
+                   Ui.EmptyMailbox("alice")
+                   Ui.Become("carol", fresh:=True)
+                   Dim carolKey() As Byte = MakeCert.GetCertificate(RegistryOp.LoadFromreg(1)).Export(Security.Cryptography.X509Certificates.X509ContentType.Cert)
+                   SMTP.SendKey(carolKey, Ui.Address("alice"), "Message contains KEY for Secure Messenger(www.product.example)Don't Reply")
+                   Ui.WaitForMail("alice", 1)
+                   Ui.Become("alice")
+                   Ui.Answer(Of Exchange)(Sub(f)
+                                              asked = f.Label1.Text
+                                              f.Cancel_Button.PerformClick()
+                                          End Sub)
+                   Ui.MainForm.ButtonSR.PerformClick()
+                   Assert.Equal("You have received a public key from carol@example.test", asked)
+                   Assert.Null(Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "carol@example.test"))
                End Sub)
     End Sub
 
@@ -175,6 +194,7 @@ Public Class MailTests
                    Dim forwarded As String = Ui.WaitForMail("carol", 1)(0)
                    Assert.Contains("Subject: Lunch", forwarded)
                    Assert.Contains("Hello Alice, lunch on Friday?", forwarded)
+                   Assert.Contains(vbLf & "MIME-Version: 1.0", forwarded)
                    Assert.Empty(Ui.Mails("alice"))
                End Sub)
     End Sub

@@ -62,6 +62,25 @@ Public Class SecureMailTests
                    Dim sent As DataGridViewRow = Ui.SelectRow(Ui.MainForm.SentGridView, "bob@example.test")
                    Assert.Equal({"Quarterly report", "Sent"}, {sent.Cells("Subject:").Value, sent.Cells("Status:").Value})
                    Assert.Single(Directory.GetFiles(Ui.WorkFolder("alice") & "/outbox"))
+
+                   ' A mail the server refuses (over its size limit) is said so and not kept as sent.
+                   Dim big(900000) As Byte
+                   Call New Random(8).NextBytes(big)
+                   File.WriteAllBytes(files(0), big)
+                   Compose("Too big", "", {files(0)})
+                   Ui.MainForm.ButtonNew.PerformClick()
+                   Assert.Contains("Please verify your SMTP settings, message has not been sent", Ui.Messages)
+                   Assert.Single(Ui.MainForm.SentGridView.Rows)
+
+                   ' More than a hundred files go into one mail.
+                   Dim many() As String = Enumerable.Range(1, 101).Select(Function(n) files(1) & n).ToArray()
+                   For Each name As String In many
+                       File.WriteAllText(name, name)
+                   Next
+                   Compose("Many files", "", many)
+                   Ui.MainForm.ButtonNew.PerformClick()
+                   Assert.Equal(2, Ui.WaitForMail("bob", 2).Count)
+                   Assert.Equal(2, Directory.GetFiles(Ui.WorkFolder("alice") & "/outbox").Length)
                End Sub)
     End Sub
 
@@ -88,10 +107,16 @@ Public Class SecureMailTests
     Public Sub Receive_DecryptsListsAndConfirmsDelivery()
         Ui.Run(Sub()
                    AliceSendsBobAMail()
-                   BobReceives()
+                   Dim served As String = Ui.Mails("bob")(0)
+                   Ui.Become("bob")
+                   ' With no forward address the mail is taken from the mailbox once it is dealt with.
+                   RegistryOp.SaveInreg("", 11)
+                   Ui.MainForm.ButtonSR.PerformClick()
+                   Assert.Empty(Ui.Mails("bob"))
                    Dim received As DataGridViewRow = Ui.SelectRow(Ui.MainForm.EmailsGridView, "alice@example.test")
                    Assert.Equal({"Quarterly report", "Decrypted"}, {received.Cells("Subject:").Value, received.Cells("Type:").Value})
-                   Assert.Single(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails", "*.eml"))
+                   Dim saved As String = Assert.Single(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails", "*.eml"))
+                   Assert.Equal(served.Split(CChar(vbLf))(0), File.ReadAllLines(saved)(0))
                    Assert.Contains("Subject: Secure Messenger Delivery Confirmation, bob@example.test,", Ui.WaitForMail("alice", 1)(0))
                    Ui.Become("alice")
                    Ui.MainForm.ButtonSR.PerformClick()
@@ -156,12 +181,19 @@ Public Class SecureMailTests
                                            End Sub)
                    Ui.MainForm.ReplyBut.PerformClick()
                    Assert.Equal({"RE: Quarterly report", "REPLY", "alice@example.test"}, compose)
-                   Ui.WaitForMail("alice", 1)
+                   Assert.DoesNotContain("Quarterly report", Ui.WaitForMail("alice", 1)(0))
                    Ui.Become("alice")
                    Ui.MainForm.ButtonSR.PerformClick()
                    Dim row As DataGridViewRow = Ui.SelectRow(Ui.MainForm.EmailsGridView, "bob@example.test")
                    Assert.Equal("RE: Quarterly report", row.Cells("Subject:").Value)
                    Assert.Equal({"Hello Bob, the figures are attached." & vbCrLf & "Thanks, Bob"}, Read(Sub() Ui.MainForm.Button1.PerformClick()))
+
+                   ' A mail from someone who is no longer a contact cannot be answered.
+                   Ui.SelectRow(Ui.MainForm.DataGridViewContacts, "bob@example.test")
+                   Ui.MainForm.ButtonRemove.PerformClick()
+                   Ui.SelectRow(Ui.MainForm.EmailsGridView, "bob@example.test")
+                   Ui.MainForm.ReplyBut.PerformClick()
+                   Assert.Contains("Please, add a contact first", Ui.Messages)
                End Sub)
     End Sub
 
@@ -243,14 +275,34 @@ Public Class SecureMailTests
                                                   ._Date = Format(Now, "d MMM yyyy HH:mm:ss"), ._CC = "", ._Received = "", ._AttachmentName = "",
                                                   ._AttachmentBody = System.Text.Encoding.ASCII.GetBytes("This is no S/MIME body!" & vbCrLf)}
                    Assert.True(SMTP.SendMyemail(Main.Myemail))
-                   Ui.WaitForMail("bob", 1)
-                   Dim warning As String = ""
-                   Ui.Answer(Of ATTENTION)(Sub(f)
-                                               warning = f.Label1.Text & f.Label4.Text
-                                               f.OK_Button.PerformClick()
-                                           End Sub)
-                   BobReceives()
-                   Assert.StartsWith("Wrong encrypted structure in email File - ", warning)
+                   ' Base64 text that is no S/MIME message either.
+                   Main.Myemail._AttachmentBody = System.Text.Encoding.ASCII.GetBytes("YSxi" & vbCrLf)
+                   Assert.True(SMTP.SendMyemail(Main.Myemail))
+                   ' A mail from another program, whose text ends without an empty line.
+                   Using client As New Net.Sockets.TcpClient("localhost", 25), reader As New StreamReader(client.GetStream()), writer As New StreamWriter(client.GetStream())
+                       writer.AutoFlush = True
+                       reader.ReadLine()
+                       For Each line As String In {"HELO test", "MAIL FROM:<alice@example.test>", "RCPT TO:<bob@example.test>", "DATA",
+                                                   "From: <alice@example.test>" & vbCrLf & "Date: " & Main.Myemail._Date & vbCrLf & "Content-Type: application/pkcs7-mime;" & vbCrLf & vbCrLf & "AAAA" & vbCrLf & ".", "QUIT"}
+                           writer.Write(line & vbCrLf)
+                           reader.ReadLine()
+                       Next
+                   End Using
+                   Ui.WaitForMail("bob", 3)
+                   Dim warnings As New List(Of String)
+                   For i As Integer = 1 To 2
+                       Ui.Answer(Of ATTENTION)(Sub(f)
+                                                   warnings.Add(f.Label1.Text & f.Label4.Text)
+                                                   f.OK_Button.PerformClick()
+                                               End Sub)
+                   Next
+                   Ui.Answer(Of WrongMess2)(Sub(f) f.Cancel_Button.PerformClick())
+                   Ui.Become("bob")
+                   Ui.Messages.Clear()
+                   Ui.MainForm.ButtonSR.PerformClick()
+                   Assert.Empty(Ui.Messages)
+                   Assert.Equal(2, warnings.Count)
+                   Assert.All(warnings, Sub(w) Assert.StartsWith("Wrong encrypted structure in email File - ", w))
                    Assert.Empty(Directory.GetFiles(Ui.WorkFolder("bob") & "/emails"))
                    Assert.Empty(Ui.MainForm.EmailsGridView.Rows)
                End Sub)

@@ -20,6 +20,13 @@ Public Class StartTests
                    Assert.Equal("pop.example.test", RegistryOp.LoadFromreg(7))
                    Dim raw As String = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SecureMessenger", "POP3", Nothing)
                    Assert.NotEqual("pop.example.test", raw)
+                   RegistryOp.SaveInreg("secret", 14)
+                   Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SecureMessenger", True)
+                       key.DeleteValue("SMTPpass")
+                   End Using
+                   ' A missing setting reads as empty and costs none of the others.
+                   Assert.Equal("", RegistryOp.LoadFromreg(14))
+                   Assert.Equal("pop.example.test", RegistryOp.LoadFromreg(7))
                    RegistryOp.SaveInreg("", 7)
                    Assert.False(RegistryOp.CheckSetupINIT())
                End Sub)

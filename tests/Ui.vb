@@ -61,10 +61,10 @@ Public Module Ui
         answers.Add(New KeyValuePair(Of String, Action(Of Form))(GetType(T).Name, Sub(f) action(CType(f, T))))
     End Sub
 
-    ''' <summary>The next folder dialog that opens is answered with this folder.</summary>
-    Public Sub AnswerFolder(ByVal dialog As FolderBrowserDialog, ByVal folder As String)
+    ''' <summary>The next folder dialog that opens is answered with this folder (or with Cancel).</summary>
+    Public Sub AnswerFolder(ByVal dialog As FolderBrowserDialog, ByVal folder As String, Optional ByVal result As DialogResult = DialogResult.OK)
         dialog.SelectedPath = folder
-        answers.Add(New KeyValuePair(Of String, Action(Of Form))("DialogForm", Sub(f) f.DialogResult = DialogResult.OK))
+        answers.Add(New KeyValuePair(Of String, Action(Of Form))("DialogForm", Sub(f) f.DialogResult = result))
     End Sub
 
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)

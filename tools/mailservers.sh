@@ -75,6 +75,7 @@ smtpd_relay_restrictions = permit_mynetworks, permit_sasl_authenticated, reject_
 maillog_file = /var/log/postfix.log
 alias_maps =
 alias_database =
+message_size_limit = 1000000
 CONF
 touch /etc/postfix/master.cf
 postfix check
