@@ -31,6 +31,10 @@ Module SMTP
         szData = System.Text.Encoding.ASCII.GetBytes(message.ToCharArray())
         NetStrm.Write(szData, 0, szData.Length)
         Dim resp As String = RdStrm.ReadLine()
+        ' A reply of several lines (EHLO's) ends with the line whose code is followed by a space.
+        Do While Mid(resp, 4, 1) = "-"
+            resp = RdStrm.ReadLine()
+        Loop
         Return resp
     End Function
 
@@ -60,9 +64,6 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        Do While Mid(resp, 4, 1) = "-"
-            resp = RdStrm.ReadLine()
-        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
@@ -248,9 +249,6 @@ Module SMTP
             End If
 
             resp = sendSMTP("EHLO " & My.Computer.Name)
-            Do While Mid(resp, 4, 1) = "-"
-                resp = RdStrm.ReadLine()
-            Loop
             'ESMTP ----------------------------
             If RegistryOp.LoadFromreg(12) = "1" Then
                 resp = sendSMTP("AUTH LOGIN")
@@ -356,9 +354,6 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        Do While Mid(resp, 4, 1) = "-"
-            resp = RdStrm.ReadLine()
-        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
@@ -507,9 +502,6 @@ Module SMTP
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
-        Do While Mid(resp, 4, 1) = "-"
-            resp = RdStrm.ReadLine()
-        Loop
         'ESMTP ----------------------------
         If RegistryOp.LoadFromreg(12) = "1" Then
             resp = sendSMTP("AUTH LOGIN")
