@@ -16,7 +16,7 @@ End Structure
 ''' <summary>
 ''' The header fields of a saved e-mail file, as POP3.TranslateHeader reads them.
 ''' </summary>
-Public Structure EmailHeder
+Public Structure EmailHeader
     Public _Error As String
     Public _From As String
     Public _To As String

@@ -36,7 +36,7 @@ Module Encryption
             bodystring = bodystring & "Content-Transfer-Encoding: base64" & ControlChars.NewLine & ControlChars.NewLine
             bodybytes = System.Text.Encoding.ASCII.GetBytes(bodystring.ToCharArray())
             counter = counter + bodybytes.Length
-            [sbyte] = ConverTo64baseArray([sbyte])
+            [sbyte] = ConvertToBase64Array([sbyte])
             [sbyte] = formatarray([sbyte], 72)
             ReDim Preserve bodybytes(counter + [sbyte].Length)
             Array.ConstrainedCopy([sbyte], 0, bodybytes, counter, [sbyte].Length)
@@ -48,7 +48,7 @@ Module Encryption
             Dim recipients As New CmsRecipientCollection(SubjectIdentifierType.IssuerAndSerialNumber, New X509Certificate2Collection({Rcert, Scert}))
             envelopedMsg.Encrypt(recipients)
             Dim encodedEnvelopedCms As Byte() = envelopedMsg.Encode()
-            encodedEnvelopedCms = ConverTo64baseArray(encodedEnvelopedCms)
+            encodedEnvelopedCms = ConvertToBase64Array(encodedEnvelopedCms)
             encodedEnvelopedCms = formatarray(encodedEnvelopedCms, 76)
             Return encodedEnvelopedCms
         Catch ex As Exception
@@ -85,7 +85,7 @@ Module Encryption
             arrText.CopyTo(arrBodyText, arrBodyTextCounter)
             arrBodyTextCounter = arrBodyTextCounter + arrText.Length
 
-            att = ConverTo64baseArray(att)
+            att = ConvertToBase64Array(att)
 
             arrText = formatarray(att, 76)
 
@@ -102,7 +102,7 @@ Module Encryption
 
     End Sub
 
-    Public Function ConverTo64baseArray(ByVal buf() As Byte) As Byte()
+    Public Function ConvertToBase64Array(ByVal buf() As Byte) As Byte()
 
         Dim temp(Int(buf.Length * 1.5)) As Char
         Convert.ToBase64CharArray(buf, 0, buf.Length, temp, 0)

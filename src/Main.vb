@@ -55,10 +55,10 @@ Public Class Main
     Private res As Boolean
     Public Shared tempfile As String
 
-    Public Function GetFileExtention(ByVal str As String) As String
+    Public Function GetFileExtension(ByVal str As String) As String
         Dim arr As String()
         arr = Split(str, ".")
-        GetFileExtention = arr(arr.Length - 1)
+        GetFileExtension = arr(arr.Length - 1)
     End Function
 
     Private Function IsInsideFolder(ByVal folder As String, ByVal target As String) As Boolean
@@ -83,8 +83,8 @@ Public Class Main
 
             Dim request As WebRequest = WebRequest.Create(sPath)
             Dim response As WebResponse = request.GetResponse()
-            Dim sreamReader As System.IO.Stream = response.GetResponseStream()
-            bm = New System.Drawing.Bitmap(sreamReader)
+            Dim imageStream As System.IO.Stream = response.GetResponseStream()
+            bm = New System.Drawing.Bitmap(imageStream)
             PictureBox1.Image = bm
 
         Catch err As WebException
@@ -223,7 +223,7 @@ esta:
 
     Public Sub UpdateMailsList()
         Dim mainmail As Email
-        Dim mailheader As EmailHeder
+        Dim mailheader As EmailHeader
         Dim dirInfo As New System.IO.DirectoryInfo(ReceivedEmailsFolder)
         Dim Fls As System.IO.FileInfo() = dirInfo.GetFiles()
         ShowError = False
@@ -485,7 +485,7 @@ esta:
     End Sub
     Public Sub UpdateSentTable()
         Dim dir As New System.IO.DirectoryInfo(SentFolder)
-        Dim mailheader As EmailHeder
+        Dim mailheader As EmailHeader
         Dim files As System.IO.FileInfo() = dir.GetFiles()
         If SentTable.Rows.Count <> files.Length Then
             SentTable.Clear()
@@ -566,7 +566,7 @@ esta:
                     DocCreated = False
                     Dim dlg As New NewMail
                     dlg.ToAddress.Text = DataGridViewContacts.CurrentRow.DataBoundItem(0)
-                    dlg.LAbelKey.Text = DataGridViewContacts.CurrentRow.DataBoundItem("Number:")
+                    dlg.LabelKey.Text = DataGridViewContacts.CurrentRow.DataBoundItem("Number:")
 
                     dlg.ShowDialog()
                     If dlg.DialogResult = DialogResult.OK Then
@@ -667,7 +667,7 @@ esta:
                 DocCreated = False
                 Dim dlg As New NewMail
                 dlg.ToAddress.Text = DataGridViewContacts.CurrentRow.DataBoundItem(0)
-                dlg.LAbelKey.Text = DataGridViewContacts.CurrentRow.DataBoundItem("Number:")
+                dlg.LabelKey.Text = DataGridViewContacts.CurrentRow.DataBoundItem("Number:")
 
                 dlg.ShowDialog()
                 If dlg.DialogResult = DialogResult.OK Then
@@ -937,23 +937,23 @@ esta:
                             count = 2048
                             F = 0
                             zipfile = CSng(100 / (entry.Size / 2048))
-                            ZIPProress.Label1.Text = "Decompress file: " & entry.Name.ToString()
-                            ZIPProress.Show()
-                            ZIPProress.BringToFront()
-                            ZIPProress.Refresh()
+                            ZIPProgress.Label1.Text = "Decompress file: " & entry.Name.ToString()
+                            ZIPProgress.Show()
+                            ZIPProgress.BringToFront()
+                            ZIPProgress.Refresh()
                             Thread.Sleep(10)
                             Do
                                 Application.DoEvents()
                                 F = F + zipfile
                                 If F > 100 Then F = 100
-                                ZIPProress.ProgressBar1.Value = CInt(Int(F))
-                                ZIPProress.BringToFront()
-                                ZIPProress.Refresh()
+                                ZIPProgress.ProgressBar1.Value = CInt(Int(F))
+                                ZIPProgress.BringToFront()
+                                ZIPProgress.Refresh()
                                 count = zipinput.Read(data, 0, data.Length)
                                 If count <= 0 Then Exit Do
                                 bw.Write(data, 0, count)
                             Loop
-                            ZIPProress.Close()
+                            ZIPProgress.Close()
                             bw.Close()
                             fs.Close()
                             entry = zipinput.GetNextEntry()
@@ -1002,7 +1002,7 @@ esta:
         If SentTable.Rows.Count > 0 Then
             Dim fn As String = SentGridView.CurrentRow.DataBoundItem(5)
             Dim to_address As String
-            Dim header As EmailHeder = POP3.TranslateHeader(fn)
+            Dim header As EmailHeader = POP3.TranslateHeader(fn)
             to_address = header._To
             If My.Computer.FileSystem.FileExists(fn) Then
                 Try
@@ -1044,21 +1044,21 @@ esta:
 
     Private Sub ViewKey_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewKey.Click
         If DataGridViewContacts.Rows.Count > 0 AndAlso DataGridViewContacts.CurrentRow.DataBoundItem("Status:") = "OK" Then
-            Dim infnewkey As Decryption.SignInfo
-            Dim sslcert As X509Certificate2
-            Dim newsertificate As New NeedKey
-            sslcert = New X509Certificate2(MakeCert.GetCertificate(DataGridViewContacts.CurrentRow.DataBoundItem("Number:")))
-            infnewkey = MakeCert.keyinfo(sslcert)
-            newsertificate.Label5.Text = "Name: " & infnewkey.Sname
-            newsertificate.Label6.Text = "Company: " & infnewkey.Scompany
-            newsertificate.Label7.Text = "E-mail: " & infnewkey.Semail
-            newsertificate.Label10.Text = "City: " & infnewkey.Scity
-            newsertificate.label8.Text = "State: " & infnewkey.Sstate
-            newsertificate.label12.Text = "Country: " & infnewkey.Scountry
-            newsertificate.Label11.Text = "Thumbprint: " & infnewkey.SThumbprint
-            newsertificate.PictureBox1.Image = Nothing
-            newsertificate.Label1.Text = "PUBLIC KEY INFO"
-            newsertificate.ShowDialog()
+            Dim info As Decryption.SignInfo
+            Dim contactCert As X509Certificate2
+            Dim keyDialog As New NeedKey
+            contactCert = New X509Certificate2(MakeCert.GetCertificate(DataGridViewContacts.CurrentRow.DataBoundItem("Number:")))
+            info = MakeCert.keyinfo(contactCert)
+            keyDialog.Label5.Text = "Name: " & info.Sname
+            keyDialog.Label6.Text = "Company: " & info.Scompany
+            keyDialog.Label7.Text = "E-mail: " & info.Semail
+            keyDialog.Label10.Text = "City: " & info.Scity
+            keyDialog.label8.Text = "State: " & info.Sstate
+            keyDialog.label12.Text = "Country: " & info.Scountry
+            keyDialog.Label11.Text = "Thumbprint: " & info.SThumbprint
+            keyDialog.PictureBox1.Image = Nothing
+            keyDialog.Label1.Text = "PUBLIC KEY INFO"
+            keyDialog.ShowDialog()
         End If
     End Sub
 
@@ -1124,7 +1124,7 @@ esta:
                 dlg.CreateDocument.Text = "REPLY"
                 dlg.Text = "Reply Email"
                 dlg.ToAddress.Text = to_address
-                dlg.LAbelKey.Text = ContactsTable.Rows(j)("Number:")
+                dlg.LabelKey.Text = ContactsTable.Rows(j)("Number:")
                 dlg.MailSubject.Text = "RE: " & EmailsGridView.CurrentRow.DataBoundItem("Subject:")
 
                 Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem(5))

@@ -19,7 +19,7 @@ Partial Class NewMail
         Me.Label2 = New System.Windows.Forms.Label()
         Me.MailSubject = New System.Windows.Forms.TextBox()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.LAbelKey = New System.Windows.Forms.Label()
+        Me.LabelKey = New System.Windows.Forms.Label()
         Me.CreateDocument = New System.Windows.Forms.Button()
         Me.AddFiles = New System.Windows.Forms.Button()
         Me.RemoveFile = New System.Windows.Forms.Button()
@@ -63,11 +63,11 @@ Partial Class NewMail
         Me.Label3.Size = New System.Drawing.Size(60, 20)
         Me.Label3.Text = "Key:"
         '
-        'LAbelKey
+        'LabelKey
         '
-        Me.LAbelKey.Location = New System.Drawing.Point(75, 67)
-        Me.LAbelKey.Name = "LAbelKey"
-        Me.LAbelKey.Size = New System.Drawing.Size(360, 20)
+        Me.LabelKey.Location = New System.Drawing.Point(75, 67)
+        Me.LabelKey.Name = "LabelKey"
+        Me.LabelKey.Size = New System.Drawing.Size(360, 20)
         '
         'CreateDocument
         '
@@ -125,7 +125,7 @@ Partial Class NewMail
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.MailSubject)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.LAbelKey)
+        Me.Controls.Add(Me.LabelKey)
         Me.Controls.Add(Me.CreateDocument)
         Me.Controls.Add(Me.AddFiles)
         Me.Controls.Add(Me.RemoveFile)
@@ -148,7 +148,7 @@ Partial Class NewMail
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents MailSubject As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents LAbelKey As System.Windows.Forms.Label
+    Friend WithEvents LabelKey As System.Windows.Forms.Label
     Friend WithEvents CreateDocument As System.Windows.Forms.Button
     Friend WithEvents AddFiles As System.Windows.Forms.Button
     Friend WithEvents RemoveFile As System.Windows.Forms.Button

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The compose window: a text note (CreateTxt) and files for the contact whose key is in
-''' LAbelKey. On SEND it leaves the files in astrFileNames, the mail in Main.Myemail and the two
+''' LabelKey. On SEND it leaves the files in astrFileNames, the mail in Main.Myemail and the two
 ''' keys in Main.Scert and Main.Rcert.
 ''' </summary>
 Public Class NewMail
@@ -38,7 +38,7 @@ Public Class NewMail
         Main.Myemail._CC = ""
         Main.Myemail._Received = ""
         Main.Scert = MakeCert.GetCertificate(RegistryOp.LoadFromreg(1))
-        Main.Rcert = MakeCert.GetCertificate(LAbelKey.Text)
+        Main.Rcert = MakeCert.GetCertificate(LabelKey.Text)
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -289,7 +289,7 @@ Module POP3
     End Sub
 
     Function GetEmailStructure(ByVal file As String) As Email
-        Dim emailheader As EmailHeder
+        Dim emailheader As EmailHeader
         GetEmailStructure._AttachmentBody = Nothing
         GetEmailStructure._From = ""
         GetEmailStructure._To = ""
@@ -596,12 +596,12 @@ Module POP3
     ' *************************************************
     ' translates the email’s header
     ' *************************************************
-    Function TranslateHeader(ByVal file As String) As EmailHeder
+    Function TranslateHeader(ByVal file As String) As EmailHeader
         Dim AA() As String
         Dim tmp As String
         Dim AB As Boolean = False
         Dim tmp2 As String
-        Dim Emailheader As EmailHeder
+        Dim Emailheader As EmailHeader
         Emailheader._Error = ""
         Emailheader._From = ""
         Emailheader._To = ""
@@ -674,7 +674,7 @@ Module POP3
     ' email file named after the sender and date, for further proccessing
     ' and displying or reading the email.
     '*****************************************************************************
-    Function SaveEmailFile(ByVal EmailH As EmailHeder) As String
+    Function SaveEmailFile(ByVal EmailH As EmailHeader) As String
         Dim Count As Byte = 0
         tmpfile = Main.TempEmail
         Dim FN, FNR As String

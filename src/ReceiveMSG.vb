@@ -25,7 +25,7 @@ Public Class ReceiveMSG
     Dim keyinfo As Decryption.SignInfo
     Dim tmpfile As String
     Dim newfile As String
-    Dim EmailH As EmailHeder
+    Dim EmailH As EmailHeader
     Dim ReceivedEmail As Email
     Dim row As DataRow
     ''' <summary>

@@ -79,8 +79,8 @@ Module compressData
 
         pb = 0
         stp = 100 / (astrFileNames.Length)
-        ZIPProress.ProgressBar1.Value = Int(pb)
-        ZIPProress.Show()
+        ZIPProgress.ProgressBar1.Value = Int(pb)
+        ZIPProgress.Show()
         System.Windows.Forms.Application.DoEvents()
 
         For Each strFile In astrFileNames
@@ -93,13 +93,13 @@ Module compressData
                 ' Everything after the last "\" or "/"
                 strEntryParts = Split(Replace(strFile, "/", "\"), "\")
                 astrFileNames(i) = strEntryParts(strEntryParts.Length - 1)
-                ZIPProress.Label1.Text = "Compressing file: " & astrFileNames(i)
+                ZIPProgress.Label1.Text = "Compressing file: " & astrFileNames(i)
                 pb = pb + stp
-                ZIPProress.ProgressBar1.Value = Int(pb)
+                ZIPProgress.ProgressBar1.Value = Int(pb)
                 For intCounter = 1 To 20
                     System.Windows.Forms.Application.DoEvents()
-                    ZIPProress.BringToFront()
-                    ZIPProress.Refresh()
+                    ZIPProgress.BringToFront()
+                    ZIPProgress.Refresh()
                 Next intCounter
 
 
@@ -141,6 +141,6 @@ Module compressData
 
         strmZipOutputStream.Finish()
         strmZipOutputStream.Close()
-        ZIPProress.Close()
+        ZIPProgress.Close()
     End Sub
 End Module

@@ -1,0 +1,2 @@
+Public Class ZIPProgress
+End Class

@@ -1,2 +1,0 @@
-Public Class ZIPProress
-End Class
