@@ -9,17 +9,15 @@ Module SMTP
     Private NetStrm As NetworkStream
     Private RdStrm As StreamReader
     Private szData() As [Byte]
-    Private ccc(1024) As Char
     Private temp As String
     Private row As DataRow
     Private pb As Single
     Private stp As Single
     Private offset As Integer
     Private buflength As Integer
-    Private tt As Integer
+    Private sentKb As Integer
 
-    Private bbb() As [Byte]
-    Private iii As Integer
+    Private authBytes() As [Byte]
 
     Private Function StripLineBreaks(ByVal value As String) As String
         If value Is Nothing Then Return value
@@ -60,7 +58,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
@@ -72,25 +70,25 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "334" Then
                 MsgBox("Invalid authentication protocol: " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "235" Then
                 MsgBox("Invalid authentication password or login " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
         End If
 
@@ -100,7 +98,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("RCPT TO: <" & rcpt & ">")
@@ -109,7 +107,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("DATA")
@@ -118,7 +116,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         pb = 0
@@ -153,7 +151,7 @@ Module SMTP
                     buflength = (myemail._AttachmentBody.Length - offset)
                 End If
                 NetStrm.Write(myemail._AttachmentBody, offset, buflength)
-                tt = Int(offset / 1024)
+                sentKb = Int(offset / 1024)
                 offset = offset + buflength
                 pb = Int(stp * offset)
                 If pb > 100 Then pb = 100
@@ -161,7 +159,7 @@ Module SMTP
 
                 Application.DoEvents()
 
-                If tt <> Int(offset / 1024) Then
+                If sentKb <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = Int(offset / 1024) & " Kb. Sent"
                     Main.StatusStrip1.Refresh()
                     Thread.Sleep(0)
@@ -188,7 +186,7 @@ Module SMTP
             End Try
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End Try
 
         '****************************************************************************
@@ -205,10 +203,8 @@ Module SMTP
 
         row = Main.SentTable.NewRow
         row("To:") = myemail._To
-        Dim mychr As New Simple3Des(myemail._From)
-        Dim temp2 As String = mychr.DecryptData(myemail._Subject)
-
-        row("Subject:") = temp2
+        Dim des As New Simple3Des(myemail._From)
+        row("Subject:") = des.DecryptData(myemail._Subject)
         row("Sent:") = CDate(myemail._Date)
         row("Size:") = CStr(Math.Round(myemail._AttachmentBody.Length / 1024, 2)) & "Kb"
         row("Status:") = "Sent"
@@ -220,7 +216,7 @@ Module SMTP
         resp = sendSMTP("QUIT")
         RdStrm.Close()
         NetStrm.Close()
-        Return vbTrue
+        Return True
     End Function
 
     Public Function SendMessage(ByVal message As String, ByVal Subj As String, ByVal emailadr As String) As Boolean
@@ -245,7 +241,7 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
 
             resp = sendSMTP("EHLO " & My.Computer.Name)
@@ -257,25 +253,25 @@ Module SMTP
                     resp = sendSMTP("QUIT")
                     RdStrm.Close()
                     NetStrm.Close()
-                    Return vbFalse
+                    Return False
                 End If
-                bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
-                resp = sendSMTP(Convert.ToBase64String(bbb))
+                authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
+                resp = sendSMTP(Convert.ToBase64String(authBytes))
                 If resp.Substring(0, 3) <> "334" Then
                     MsgBox("Invalid authentication protocol: " & resp)
                     resp = sendSMTP("QUIT")
                     RdStrm.Close()
                     NetStrm.Close()
-                    Return vbFalse
+                    Return False
                 End If
-                bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
-                resp = sendSMTP(Convert.ToBase64String(bbb))
+                authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
+                resp = sendSMTP(Convert.ToBase64String(authBytes))
                 If resp.Substring(0, 3) <> "235" Then
                     MsgBox("Invalid authentication password or login " & resp)
                     resp = sendSMTP("QUIT")
                     RdStrm.Close()
                     NetStrm.Close()
-                    Return vbFalse
+                    Return False
                 End If
             End If
 
@@ -285,7 +281,7 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
 
             resp = sendSMTP("RCPT TO: <" & rcpt & ">")
@@ -294,7 +290,7 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
 
             resp = sendSMTP("DATA")
@@ -315,7 +311,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbTrue
+            Return True
 
         Catch ex As Exception
             Try
@@ -325,7 +321,7 @@ Module SMTP
             RdStrm.Close()
             NetStrm.Close()
             MsgBox(ex.Message)
-            Return vbFalse
+            Return False
         End Try
     End Function
 
@@ -350,7 +346,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
@@ -362,25 +358,25 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "334" Then
                 MsgBox("Invalid authentication protocol: " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "235" Then
                 MsgBox("Invalid authentication password or login " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
         End If
 
@@ -390,7 +386,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("RCPT TO: <" & rcpt & ">")
@@ -399,7 +395,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("DATA")
@@ -408,7 +404,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         Dim HeaderForEmailBody As String = ""
@@ -439,13 +435,13 @@ Module SMTP
                     buflength = (myemail._AttachmentBody.Length - offset)
                 End If
                 NetStrm.Write(myemail._AttachmentBody, offset, buflength)
-                tt = Int(offset / 1024)
+                sentKb = Int(offset / 1024)
                 offset = offset + buflength
                 pb = Int(stp * offset)
                 If pb > 100 Then pb = 100
                 Main.ProgBar1.Value = pb
                 Application.DoEvents()
-                If tt <> Int(offset / 1024) Then
+                If sentKb <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = Int(offset / 1024) & " Kb. Forwarded"
                     Main.StatusStrip1.Refresh()
                     Thread.Sleep(0)
@@ -470,10 +466,10 @@ Module SMTP
             End Try
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End Try
 
-        Return vbTrue
+        Return True
 
     End Function
 
@@ -498,7 +494,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("EHLO " & My.Computer.Name)
@@ -510,25 +506,25 @@ Module SMTP
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(13).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "334" Then
                 MsgBox("Invalid authentication protocol: " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
-            bbb = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
-            resp = sendSMTP(Convert.ToBase64String(bbb))
+            authBytes = System.Text.Encoding.ASCII.GetBytes(RegistryOp.LoadFromreg(14).ToCharArray())
+            resp = sendSMTP(Convert.ToBase64String(authBytes))
             If resp.Substring(0, 3) <> "235" Then
                 MsgBox("Invalid authentication password or login " & resp)
                 resp = sendSMTP("QUIT")
                 RdStrm.Close()
                 NetStrm.Close()
-                Return vbFalse
+                Return False
             End If
         End If
 
@@ -538,7 +534,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("RCPT TO: <" & rcpt & ">")
@@ -547,7 +543,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         resp = sendSMTP("DATA")
@@ -556,7 +552,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End If
 
         Dim body As String
@@ -593,7 +589,7 @@ Module SMTP
                 End If
                 NetStrm.Write(szData, offset, buflength)
 
-                tt = Int(offset / 1024)
+                sentKb = Int(offset / 1024)
                 offset = offset + buflength
                 pb = Int(stp * offset)
 
@@ -601,7 +597,7 @@ Module SMTP
                 Main.ProgBar1.Value = pb
                 Application.DoEvents()
 
-                If tt <> Int(offset / 1024) Then
+                If sentKb <> Int(offset / 1024) Then
                     Main.StatusLabel1.Text = offset & "bytes of the Key Sent"
                     Main.StatusStrip1.Refresh()
                 End If
@@ -615,7 +611,7 @@ Module SMTP
             resp = sendSMTP("QUIT")
             RdStrm.Close()
             NetStrm.Close()
-            Return vbTrue
+            Return True
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -627,7 +623,7 @@ Module SMTP
             End Try
             RdStrm.Close()
             NetStrm.Close()
-            Return vbFalse
+            Return False
         End Try
 
     End Function
