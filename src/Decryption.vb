@@ -12,8 +12,8 @@ Module Decryption
     Private tmp, tmp1 As String
     Private splittmp() As String
     Private subj As X509IssuerSerial
-    Private buf, bbb As Byte()
-    Private i, j As Integer
+    Private content As Byte()
+    Private i As Integer
     Private start As Integer
     Structure SignInfo
         Dim Sname As String
@@ -29,14 +29,14 @@ Module Decryption
     Public signer As SignerInfo
     Public signerinfo As SignInfo
 
-    Public Function DecryptMsg(ByVal encodedEnvelopedCms() As Byte, ByRef yes As String) As Byte()
+    Public Function DecryptMsg(ByVal encodedEnvelopedCms() As Byte, ByRef status As String) As Byte()
         tmp = ""
         Dim myenvlp As EnvelopedCms = New EnvelopedCms
         tmp = System.Text.Encoding.ASCII.GetString(encodedEnvelopedCms)
         Try
             'Check for Certificate
             myenvlp.Decode(encodedEnvelopedCms)
-            yes = True
+            status = True
 
             ' Lets decrypt the message
             i = myenvlp.Certificates.Count
@@ -48,30 +48,30 @@ Module Decryption
             signerinfo.SThumbprint = "Not available"
             tmp = subj.IssuerName
             myenvlp.Decrypt(New System.Security.Cryptography.X509Certificates.X509Certificate2Collection(MakeCert.GetCertificate(RegistryOp.LoadFromreg(1))))
-            bbb = myenvlp.ContentInfo.Content
+            content = myenvlp.ContentInfo.Content
             start = 0
-            If bbb.Length < 4 Then
-                yes = "Structure"
+            If content.Length < 4 Then
+                status = "Structure"
                 Return Nothing
             End If
-            For i = 0 To bbb.Length - 4
-                If bbb(i) = 13 And bbb(i + 1) = 10 And bbb(i + 2) = 13 And bbb(i + 3) = 10 Then
+            For i = 0 To content.Length - 4
+                If content(i) = 13 And content(i + 1) = 10 And content(i + 2) = 13 And content(i + 3) = 10 Then
                     start = i + 4
                     Exit For
                 End If
             Next
             If start = 0 Then
-                yes = "Structure"
+                status = "Structure"
                 Return Nothing
             End If
-            Dim arr(bbb.Length - start - 1) As Byte
-            Array.ConstrainedCopy(bbb, start, arr, 0, (bbb.Length - start - 1))
+            Dim arr(content.Length - start - 1) As Byte
+            Array.ConstrainedCopy(content, start, arr, 0, (content.Length - start - 1))
             arr = Convert.FromBase64CharArray(System.Text.Encoding.ASCII.GetChars(arr), 0, arr.Length - 1)
 
             Dim signedmsg As New SignedCms
             signedmsg.Decode(arr)
             If Not VerifyMsg(arr) Then
-                yes = "Structure"
+                status = "Structure"
                 Return Nothing
             End If
             signer = signedmsg.SignerInfos(0)
@@ -99,12 +99,12 @@ Module Decryption
                         signerinfo.Semail = Trim(tmp1.Substring(3, tmp1.Length - 3))
                 End Select
             Next
-            bbb = signedmsg.ContentInfo.Content
+            content = signedmsg.ContentInfo.Content
 
         Catch ex As Exception
             If (tmp <> "") And ex.Message.Substring(0, 15) <> "ASN1 unexpected" Then
 
-                yes = "Certificate"
+                status = "Certificate"
 
                 splittmp = Split(tmp, ",")
                 For Each tmp1 In splittmp
@@ -136,13 +136,13 @@ Module Decryption
                     NeedKey.ShowDialog()
                 End If
             Else
-                yes = "Structure"
+                status = "Structure"
             End If
             DecryptMsg = Nothing
             Exit Function
         End Try
-        yes = "True"
-        Return bbb
+        status = "True"
+        Return content
     End Function
 
     Public Function VerifyMsg(ByVal encodedSignedCms() As Byte) As Boolean

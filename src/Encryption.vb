@@ -5,41 +5,35 @@ Imports System.IO
 
 Module Encryption
 
-    Dim filestring, tmp, tmp1, tmp2 As String
+    Dim tmp2 As String
     Dim bodystring As String
-    Private i, j As Integer
+    Private i As Integer
 
-    Public Function encoding(ByVal mmm As Byte(), ByVal Scert As System.Security.Cryptography.X509Certificates.X509Certificate2, ByVal Rcert As System.Security.Cryptography.X509Certificates.X509Certificate2) As Byte()
+    Public Function SignAndEncrypt(ByVal content As Byte(), ByVal Scert As System.Security.Cryptography.X509Certificates.X509Certificate2, ByVal Rcert As System.Security.Cryptography.X509Certificates.X509Certificate2) As Byte()
 
         Try
-            Dim encoder As System.Text.Encoding
             Dim bodybytes As Byte()
-            Dim [sbyte] As Byte()
+            Dim signedBytes As Byte()
             Dim signer As CmsSigner
-            Dim bcont As Boolean = False
-
-            Dim benv As Boolean = False
-
             Dim counter As Integer
-            encoder = System.Text.Encoding.ASCII
 
 
             counter = 0
             ' sign
-            Dim msgContent As New ContentInfo(mmm)
+            Dim msgContent As New ContentInfo(content)
             Dim signedMsg As New SignedCms(msgContent)
             signer = New CmsSigner(Scert)
 
             signedMsg.ComputeSignature(signer)
-            [sbyte] = signedMsg.Encode()
+            signedBytes = signedMsg.Encode()
             bodystring = "Content-Type: application/pkcs7-mime; name=""smime.p7m""" & ControlChars.NewLine
             bodystring = bodystring & "Content-Transfer-Encoding: base64" & ControlChars.NewLine & ControlChars.NewLine
             bodybytes = System.Text.Encoding.ASCII.GetBytes(bodystring.ToCharArray())
             counter = counter + bodybytes.Length
-            [sbyte] = ConvertToBase64Array([sbyte])
-            [sbyte] = formatarray([sbyte], 72)
-            ReDim Preserve bodybytes(counter + [sbyte].Length)
-            Array.ConstrainedCopy([sbyte], 0, bodybytes, counter, [sbyte].Length)
+            signedBytes = ConvertToBase64Array(signedBytes)
+            signedBytes = formatarray(signedBytes, 72)
+            ReDim Preserve bodybytes(counter + signedBytes.Length)
+            Array.ConstrainedCopy(signedBytes, 0, bodybytes, counter, signedBytes.Length)
 
             msgContent = New ContentInfo(bodybytes)
 
@@ -92,7 +86,7 @@ Module Encryption
             Array.ConstrainedCopy(arrText, 0, arrBodyText, arrBodyTextCounter, arrText.Length)
             arrBodyTextCounter = arrBodyTextCounter + arrText.Length
             ReDim Preserve arrBodyText(arrBodyTextCounter)
-            myemail._AttachmentBody = encoding(arrBodyText, Sendercert, Receivcert)
+            myemail._AttachmentBody = SignAndEncrypt(arrBodyText, Sendercert, Receivcert)
 
         Catch ex As Exception
             MsgBox("Error: " & ex.Message & " Occured during encryption process. Posible due to malfunction" & ControlChars.NewLine & "of another program or hardware malfunction. Try again")
