@@ -159,7 +159,7 @@ Module POP3
         Dim strR As String
 
         tmpfile = Main.TempEmail
-        Dim x As New StreamWriter(tmpfile, False) ' create temp file
+        Dim writer As New StreamWriter(tmpfile, False) ' create temp file
         Try
             ' receive size of the message
             MsgString = "LIST " & msgindex.ToString & vbCrLf
@@ -171,7 +171,7 @@ Module POP3
             strR = Main.RdStrm.ReadLine
         Catch excp As InvalidOperationException
             MsgBox("Message Retrival Failed: " & vbCrLf & Err.ToString)
-            x.Close()
+            writer.Close()
             GetMessage = False
             Exit Function
         End Try
@@ -190,7 +190,7 @@ Module POP3
             Dim Line, Percentage, space As Single
             space = CSng(103 / i)
             strR = Main.RdStrm.ReadLine  'read email line by line
-            x.WriteLine(strR)
+            writer.WriteLine(strR)
             Line = strR.Length
             Main.ProgBar1.Value = 0
             Main.StatusLabel1.Text = "0 Kb."
@@ -213,21 +213,21 @@ Module POP3
                         Main.StatusStrip1.Refresh()
                         Application.DoEvents()
                     End If
-                    x.WriteLine(strR)    ' save line
+                    writer.WriteLine(strR)    ' save line
                 End While
                 Main.StatusLabel1.Text = "<< Progress bar"
                 Main.ProgBar1.Value = 0
-                x.Close()
+                writer.Close()
                 GetMessage = True
             Catch excp As Exception
                 POPQuit()
                 MsgBox(excp.Message)
                 Main.StatusLabel1.Text = "Communication Error"
                 Main.ProgBar1.Value = 0
-                x.Close()
+                writer.Close()
             End Try
         Else
-            x.Close()
+            writer.Close()
         End If
     End Function
 
@@ -473,24 +473,24 @@ Module POP3
     End Function
 
     Function getbody(ByVal file As String) As Byte()
-        Dim x As New StreamReader(file)
+        Dim reader As New StreamReader(file)
         Dim multimime As Boolean = False
-        Dim FLINFO As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
-        Dim j As Integer = FLINFO.Length
+        Dim info As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
+        Dim j As Integer = info.Length
         i = 0
         Dim bin(j + 10) As Byte
         Dim Str1 As String
         Dim count1(), Str2 As String
         Dim tmp As Byte()
         Do
-            Str2 = x.ReadLine
+            Str2 = reader.ReadLine
             count1 = Split(Str2, "application/pkcs7-mime", , CompareMethod.Binary)
             If count1.Length > 1 Then multimime = True
         Loop While Str2 <> ""
-        Str1 = x.ReadLine
+        Str1 = reader.ReadLine
 
         If Str1 = "This is a multi-part message in MIME format." Or multimime = False Then
-            x.Close()
+            reader.Close()
             Return Nothing
         End If
         Str1 = Str1 & vbCrLf
@@ -499,10 +499,10 @@ Module POP3
             tmp = System.Text.Encoding.ASCII.GetBytes(Str1.ToCharArray())
             Array.ConstrainedCopy(tmp, 0, bin, i, tmp.Length)
             Try
-                Str1 = x.ReadLine
+                Str1 = reader.ReadLine
             Catch excp As Exception
                 MsgBox(excp.Message)
-                x.Close()
+                reader.Close()
                 Return Nothing
             End Try
             Str1 = Str1 & vbCrLf
@@ -511,22 +511,22 @@ Module POP3
         Loop While Str1 <> vbCrLf
 
         ReDim Preserve bin(i - 3)
-        x.Close()
+        reader.Close()
         Return bin
 
     End Function
 
     Function GetForwardBody(ByVal file As String) As Byte()
-        Dim x As New StreamReader(file)
+        Dim reader As New StreamReader(file)
         Dim multimime As Boolean = False
-        Dim FLINFO As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
-        Dim j As Integer = FLINFO.Length
+        Dim info As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
+        Dim j As Integer = info.Length
         i = 0
         Dim bin(j) As Byte
         Dim Str1, Str12 As String
         Dim tmp As Byte()
         Do
-            Str1 = x.ReadLine
+            Str1 = reader.ReadLine
             If Str1.Length > 12 Then
                 Str12 = Str1.Substring(0, 13)
             Else
@@ -540,39 +540,39 @@ Module POP3
                 Application.DoEvents()
                 tmp = System.Text.Encoding.ASCII.GetBytes(Str1.ToCharArray())
                 Array.ConstrainedCopy(tmp, 0, bin, i, tmp.Length)
-                Str1 = x.ReadLine
+                Str1 = reader.ReadLine
                 Str1 = Str1 & vbCrLf
                 i += tmp.Length
             Loop While Str1 <> "." & vbCrLf
 
         Catch excp As Exception
             MsgBox(excp.Message)
-            x.Close()
+            reader.Close()
             Return Nothing
         End Try
 
         ReDim Preserve bin(i - 1)
-        x.Close()
+        reader.Close()
         Return bin
 
     End Function
 
     Function getencryptedbody(ByVal file As String) As Byte()
-        Dim x As New StreamReader(file)
+        Dim reader As New StreamReader(file)
         Dim multimime As Boolean = False
-        Dim FLINFO As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
-        Dim j As Integer = FLINFO.Length
+        Dim info As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
+        Dim j As Integer = info.Length
         i = 0
         Dim bin(j) As Byte
         Dim Str1 As String
         Dim tmp As Byte()
         Do
-            Str1 = x.ReadLine
+            Str1 = reader.ReadLine
         Loop While Not Str1 = ""
-        Str1 = x.ReadLine
+        Str1 = reader.ReadLine
 
         If Str1 = "This is a multi-part message in MIME format." Then
-            x.Close()
+            reader.Close()
             Return Nothing
         End If
         Try
@@ -580,16 +580,16 @@ Module POP3
                 Application.DoEvents()
                 tmp = Convert.FromBase64String(Str1)
                 Array.ConstrainedCopy(tmp, 0, bin, i, tmp.Length)
-                Str1 = x.ReadLine
+                Str1 = reader.ReadLine
                 i += tmp.Length
             Loop While Not Str1 = ""
         Catch excp As Exception
-            x.Close()
+            reader.Close()
             Return Nothing
         End Try
 
         ReDim Preserve bin(i)
-        x.Close()
+        reader.Close()
         Return bin
     End Function
 
@@ -597,10 +597,9 @@ Module POP3
     ' translates the email’s header
     ' *************************************************
     Function TranslateHeader(ByVal file As String) As EmailHeader
-        Dim AA() As String
+        Dim fields() As String
         Dim tmp As String
-        Dim AB As Boolean = False
-        Dim tmp2 As String
+        Dim line As String
         Dim Emailheader As EmailHeader
         Emailheader._Error = ""
         Emailheader._From = ""
@@ -616,17 +615,17 @@ Module POP3
             Return Emailheader
         End If
         Try
-            Dim FLifo As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
-            Emailheader._Size = CStr(Math.Round(FLifo.Length / 1024, 2)) & "Kb"
-            Dim H As New StreamReader(file)
+            Dim info As FileInfo = My.Computer.FileSystem.GetFileInfo(file)
+            Emailheader._Size = CStr(Math.Round(info.Length / 1024, 2)) & "Kb"
+            Dim reader As New StreamReader(file)
             Dim DateRef As Boolean = False
             Dim DateParts() As String
             Do
-                tmp2 = H.ReadLine
-                AA = Split(tmp2, ":", , CompareMethod.Binary)
-                If AA.Length > 1 Then
-                    tmp = AA(1)
-                    Select Case AA(0).ToLower
+                line = reader.ReadLine
+                fields = Split(line, ":", , CompareMethod.Binary)
+                If fields.Length > 1 Then
+                    tmp = fields(1)
+                    Select Case fields(0).ToLower
                         Case "from"
                             Emailheader._From = ClearEmailName(tmp)
                         Case "to"
@@ -634,14 +633,14 @@ Module POP3
                         Case "cc"
                             Emailheader._CC = ClearEmailName(tmp)
                         Case "subject"
-                            Emailheader._Subject = Trim(tmp2.Substring(8, tmp2.Length - 8))
+                            Emailheader._Subject = Trim(line.Substring(8, line.Length - 8))
                         Case "date"
-                            If AA.Length >= 4 Then
-                                DateParts = Split(AA(1), "???", , CompareMethod.Binary)
+                            If fields.Length >= 4 Then
+                                DateParts = Split(fields(1), "???", , CompareMethod.Binary)
                                 If DateParts.Length > 1 Then
                                     DateRef = True
-                                    Emailheader._Date = ":" & AA(2) & ":" & AA(3).Substring(0, 2)
-                                Else : Emailheader._Date = AA(1) & ":" & AA(2) & ":" & AA(3).Substring(0, 2)
+                                    Emailheader._Date = ":" & fields(2) & ":" & fields(3).Substring(0, 2)
+                                Else : Emailheader._Date = fields(1) & ":" & fields(2) & ":" & fields(3).Substring(0, 2)
 
                                 End If
                             Else
@@ -650,15 +649,15 @@ Module POP3
                             End If
                         Case "x-originalarrivaltime"
                             If DateRef = True Then
-                                Emailheader._Date = AA(1) & Emailheader._Date
+                                Emailheader._Date = fields(1) & Emailheader._Date
                             End If
                         Case "content-type"
                             Emailheader._type = Trim(tmp)
                     End Select
                 End If
-            Loop Until tmp2 = ""
+            Loop Until line = ""
             Emailheader._Error = ""
-            H.Close()
+            reader.Close()
 
         Catch excp As Exception
             If Emailheader._Date = "" Then
