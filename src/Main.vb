@@ -130,8 +130,7 @@ Public Class Main
         Dim files As System.IO.FileInfo() = direk.GetFiles()
         Dim newRecord, daterow As DataRow
         Dim coincidence As Boolean
-        Dim NewContactTable As New DataTable("Contacts")
-        NewContactTable = ContactsTable.Clone
+        Dim NewContactTable As DataTable = ContactsTable.Clone
         For Each File As System.IO.FileInfo In files
             Application.DoEvents()
             Try
@@ -237,15 +236,14 @@ esta:
                     If mainmail._AttachmentBody IsNot Nothing Then
                         Dim newDocRecord As DataRow = EmailsTable.NewRow
                         newDocRecord("From:") = mainmail._From
-                        Dim tmp As New Simple3Des(mainmail._From)
-                        Dim buf As String = tmp.DecryptData(mainmail._Subject)
-                        newDocRecord("Subject:") = buf
+                        Dim des As New Simple3Des(mainmail._From)
+                        newDocRecord("Subject:") = des.DecryptData(mainmail._Subject)
                         Try
                             newDocRecord("Received:") = CDate(mainmail._Received)
                         Catch ex As Exception
                             newDocRecord("Received:") = Format(Now(), "d MMM yyyy HH:mm:ss")
                         End Try
-                        newDocRecord("Size:") = CStr(Math.Round(CDbl(mainmail._AttachmentBody.Length / 1024), 2)) & "Kb"
+                        newDocRecord("Size:") = CStr(Math.Round(mainmail._AttachmentBody.Length / 1024, 2)) & "Kb"
                         newDocRecord("Type:") = EmailGOODtype
                         newDocRecord("FName:") = File.FullName
                         EmailsTable.Rows.Add(newDocRecord)
@@ -266,8 +264,7 @@ esta:
                 End If
             Next
         Else
-            Dim NewMailsTable As New DataTable
-            NewMailsTable = EmailsTable.Copy
+            Dim NewMailsTable As DataTable = EmailsTable.Copy
             NewMailsTable.Clear()
             Dim File As System.IO.FileInfo
             For Each File In Fls
@@ -289,16 +286,15 @@ esta:
                         If mainmail._AttachmentBody IsNot Nothing Then
                             Dim newDocRecord As DataRow = NewMailsTable.NewRow
                             newDocRecord("From:") = mainmail._From
-                            Dim tmp As New Simple3Des(mainmail._From)
-                            Dim buf As String = tmp.DecryptData(mainmail._Subject)
-                            newDocRecord("Subject:") = buf
+                            Dim des As New Simple3Des(mainmail._From)
+                            newDocRecord("Subject:") = des.DecryptData(mainmail._Subject)
                             Try
                                 newDocRecord("Received:") = CDate(mainmail._Received)
                             Catch ex As Exception
                                 newDocRecord("Received:") = Format(Now(), "d MMM yyyy HH:mm:ss")
                             End Try
 
-                            newDocRecord("Size:") = CStr(Math.Round(CDbl(mainmail._AttachmentBody.Length / 1024), 2)) & "Kb"
+                            newDocRecord("Size:") = CStr(Math.Round(mainmail._AttachmentBody.Length / 1024, 2)) & "Kb"
                             newDocRecord("Type:") = EmailGOODtype
                             newDocRecord("FName:") = File.FullName
                             NewMailsTable.Rows.Add(newDocRecord)
@@ -496,11 +492,10 @@ esta:
                     If mailheader._type = "application/pkcs7-mime;" Then
                         Dim newRecord As DataRow = SentTable.NewRow
                         newRecord("To:") = mailheader._To
-                        Dim x As New Simple3Des(mailheader._From)
-                        Dim buf As String = x.DecryptData(mailheader._Subject)
-                        newRecord("Subject:") = buf
+                        Dim des As New Simple3Des(mailheader._From)
+                        newRecord("Subject:") = des.DecryptData(mailheader._Subject)
                         newRecord("Sent:") = CDate(mailheader._Date)
-                        newRecord("Size:") = CStr(Math.Round(CDbl(File.Length / 1024), 2)) & "Kb"
+                        newRecord("Size:") = CStr(Math.Round(File.Length / 1024, 2)) & "Kb"
                         If File.Name.Substring(File.Name.Length - 5, 1) = "D" Then newRecord("Status:") = "Delivered" Else newRecord("Status:") = "Sent"
                         newRecord("FName:") = File.FullName
                         SentTable.Rows.Add(newRecord)
@@ -521,7 +516,6 @@ esta:
         Dim column As DataColumn = New DataColumn
         column.DataType = System.Type.GetType("System.String")
         column.ColumnName = "Address:"
-        column.AutoIncrement = False
         column.AutoIncrement = False
         column.[ReadOnly] = True
         column.Unique = False
@@ -576,9 +570,8 @@ esta:
                             compressData.ZIP(NewMail.astrFileNames, TempZip)
                             Refresh()
                             Encryption.Encryptemail(Myemail, Scert, Rcert)
-                            Dim tmp As New Simple3Des(Myemail._From)
-                            Dim buf As String = tmp.EncryptData(Myemail._Subject)
-                            Myemail._Subject = buf
+                            Dim des As New Simple3Des(Myemail._From)
+                            Myemail._Subject = des.EncryptData(Myemail._Subject)
                             res = SMTP.SendMyemail(Myemail)
                             If Not res Then MsgBox("Please verify your SMTP settings, message has not been sent")
                         Catch expt As Exception
@@ -677,9 +670,8 @@ esta:
                         compressData.ZIP(NewMail.astrFileNames, TempZip)
                         Refresh()
                         Encryption.Encryptemail(Myemail, Scert, Rcert)
-                        Dim tmp As New Simple3Des(Myemail._From)
-                        Dim buf As String = tmp.EncryptData(Myemail._Subject)
-                        Myemail._Subject = buf
+                        Dim des As New Simple3Des(Myemail._From)
+                        Myemail._Subject = des.EncryptData(Myemail._Subject)
                         res = SMTP.SendMyemail(Myemail)
                         If Not res Then MsgBox("Please verify your SMTP settings, message has not been sent")
                     Catch expt As Exception
@@ -839,7 +831,7 @@ esta:
             For Each dataGridRow In dataGridRows
                 ' Retrieve the row to be deleted and
                 ' remove it from the DataGridView control.
-                tmp = dataGridRow.DataBoundItem(5)
+                tmp = dataGridRow.DataBoundItem("FName:")
                 Try
                     My.Computer.FileSystem.DeleteFile(tmp, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin, FileIO.UICancelOption.ThrowException)
                 Catch ex As Exception
@@ -861,7 +853,7 @@ esta:
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim dlg As View
         If SentTable.Rows.Count > 0 Then
-            Myemail = POP3.GetEmailStructure(SentGridView.CurrentRow.DataBoundItem(5))
+            Myemail = POP3.GetEmailStructure(SentGridView.CurrentRow.DataBoundItem("FName:"))
             If Myemail._AttachmentBody IsNot Nothing Then
                 My.Computer.FileSystem.WriteAllBytes(TempZip, Myemail._AttachmentBody, False)
                 dlg = New View
@@ -889,7 +881,7 @@ esta:
         If EmailsTable.Rows.Count > 0 Then
             ShowError = True
             Dim dlg As View
-            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem(5))
+            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem("FName:"))
             If Myemail._CC = "Structure" Then UpdateMailsList()
             If Myemail._AttachmentBody IsNot Nothing Then
                 My.Computer.FileSystem.WriteAllBytes(TempZip, Myemail._AttachmentBody, False)
@@ -907,7 +899,7 @@ esta:
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If EmailsTable.Rows.Count > 0 Then
-            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem(5))
+            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem("FName:"))
             If Myemail._AttachmentBody IsNot Nothing Then
                 My.Computer.FileSystem.WriteAllBytes(TempZip, Myemail._AttachmentBody, False)
                 FolderBrowserDialog1.Description = "Select Working Folder for extracting"
@@ -978,7 +970,7 @@ esta:
         If EmailsTable.Rows.Count > 0 Then
             ShowError = True
             Dim dlg As View
-            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem(5))
+            Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem("FName:"))
             If Myemail._CC = "Structure" Then UpdateMailsList()
             If Myemail._AttachmentBody IsNot Nothing Then
                 My.Computer.FileSystem.WriteAllBytes(TempZip, Myemail._AttachmentBody, False)
@@ -1000,7 +992,7 @@ esta:
         Me.ButtonSR.Enabled = False
         Timer1.Stop()
         If SentTable.Rows.Count > 0 Then
-            Dim fn As String = SentGridView.CurrentRow.DataBoundItem(5)
+            Dim fn As String = SentGridView.CurrentRow.DataBoundItem("FName:")
             Dim to_address As String
             Dim header As EmailHeader = POP3.TranslateHeader(fn)
             to_address = header._To
@@ -1127,7 +1119,7 @@ esta:
                 dlg.LabelKey.Text = ContactsTable.Rows(j)("Number:")
                 dlg.MailSubject.Text = "RE: " & EmailsGridView.CurrentRow.DataBoundItem("Subject:")
 
-                Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem(5))
+                Myemail = POP3.GetEmailStructure(EmailsGridView.CurrentRow.DataBoundItem("FName:"))
                 If Myemail._CC = "Structure" Then UpdateMailsList()
                 If Myemail._AttachmentBody IsNot Nothing Then
                     My.Computer.FileSystem.WriteAllBytes(TempZip, Myemail._AttachmentBody, False)
@@ -1170,8 +1162,8 @@ esta:
                         compressData.ZIP(NewMail.astrFileNames, TempZip)
                         Refresh()
                         Encryption.Encryptemail(Myemail, Scert, Rcert)
-                        Dim tmp As New Simple3Des(Myemail._From)
-                        Myemail._Subject = tmp.EncryptData(Myemail._Subject)
+                        Dim des As New Simple3Des(Myemail._From)
+                        Myemail._Subject = des.EncryptData(Myemail._Subject)
                         res = SMTP.SendMyemail(Myemail)
                         If Not res Then MsgBox("Please verify your SMTP settings, message has not been sent")
                     Catch expt As Exception
