@@ -1,11 +1,10 @@
 Imports System.Security.Cryptography.X509Certificates
 Public Class CertificateData
     'This form generates the certificate using makecert.exe.  
-    Public Shared sname As String
+    Public Shared makecertArguments As String
     Public Shared subjname As String
     Public Shared file As String
     Dim bin() As Byte
-    Dim Scert As New X509Certificate2
     Dim cert As New X509Certificate2
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
@@ -23,10 +22,10 @@ Public Class CertificateData
         subjname = "CN=" & TextBoxName.Text + ", OU=" & TextBoxCompany.Text + ", O=" & TextBoxCompany.Text + ", L=" _
                  & TextBoxCity.Text + ", S=" + TextBoxState.Text + ", C=" + TextBoxCountry.Text + ", E=" + TextBoxmail.Text
 
-        sname = "-r -pe -$ individual -n " + Chr(34) & subjname.Replace(Chr(34), "") & Chr(34) + " -b 01/01/2006 -e " & Now.AddYears(8).ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & " -sky exchange -l www.cyrevan.com.au -ss my"
+        makecertArguments = "-r -pe -$ individual -n " + Chr(34) & subjname.Replace(Chr(34), "") & Chr(34) + " -b 01/01/2006 -e " & Now.AddYears(8).ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & " -sky exchange -l www.cyrevan.com.au -ss my"
 
         Try
-            Runcertmaker(sname)
+            Runcertmaker(makecertArguments)
         Catch exc As Exception
             MsgBox(exc.Message)
             Me.Close()

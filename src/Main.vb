@@ -37,10 +37,6 @@ Public Class Main
     Public Shared DocCreated As Boolean = False
 
     Private printFont As Font
-    Private buf As Byte()
-    Private buf2 As Byte()
-    Private strFileNames() As String
-    Private strarr() As String
     Public KeysFolder As String = RegistryOp.LoadFromreg(6) & "\keys\"
     Public SentFolder As String = RegistryOp.LoadFromreg(6) & "\outbox\"
     Public ReceivedEmailsFolder As String = RegistryOp.LoadFromreg(6) & "\emails\"

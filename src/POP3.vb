@@ -12,9 +12,6 @@ Module POP3
     Dim res As Boolean
     Dim i, j As Integer
     Dim Server As TcpClient
-    Dim msg, origmsg() As Byte
-    Dim bin() As Byte
-    Dim Mycert As New System.Security.Cryptography.X509Certificates.X509Certificate2
     Public mailsize As Integer = 0
 
     Function noquotes(ByVal str As String) As String

@@ -63,7 +63,6 @@ Public Class Setup
         Me.FolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
         If FolderBrowserDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             dirname = FolderBrowserDialog1.SelectedPath
-            Dim pathnamewf As String = System.IO.Path.GetDirectoryName(dirname)
         Else
             Exit Sub
         End If
